@@ -22,11 +22,7 @@ Public Class SiteFixture
         BaseUrl = "http://127.0.0.1:" & IntPort
         DbPath = Path.Combine(Path.GetTempPath(), "welnono-test-" & IntPort & ".db")
         File.Delete(DbPath)
-        Dim StrRoot As String = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(StrRoot, "start.sh"))
-            StrRoot = Path.GetDirectoryName(StrRoot.TrimEnd("/"c))
-        Loop
-        Dim objInfo As New ProcessStartInfo("bash", "start.sh") With {.WorkingDirectory = StrRoot, .UseShellExecute = False}
+        Dim objInfo As New ProcessStartInfo("bash", "start.sh") With {.WorkingDirectory = FnRepoRoot(), .UseShellExecute = False}
         objInfo.EnvironmentVariables("WELNONO_PORT") = CStr(IntPort)
         objInfo.EnvironmentVariables("WELNONO_NOBUILD") = "1"
         objInfo.EnvironmentVariables("WELNONO_DB") = DbPath
