@@ -13,7 +13,6 @@ Imports System.web.mail
 Imports System.EventArgs
 Imports System.Security.Permissions
 Imports System.Threading.Thread
-Imports System.String
 Imports System.Data.SqlClient
 Imports TTDateWeb
 Imports System.Web.HttpContext
