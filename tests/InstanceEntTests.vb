@@ -36,7 +36,7 @@ Public Class InstanceEntTests
                        "TTNPremAmount", "25000", "TXTAgentID", "AG01", "MULAccountDet", "House at Kandy" & vbCrLf & "Second line",
                        "GRDNomineeDetails$XML", StrNominees, "HDNCusAdd", "<ADDRESS><ADDR><Line1>1 New Road</Line1></ADDR></ADDRESS>")
         Assert.Contains("waits for authorisation", objWeb.Message())
-        objWeb.Toolbar("L")
+        objWeb.Toolbar("Z")
     End Sub
 
     <Fact>
@@ -60,12 +60,12 @@ Public Class InstanceEntTests
         objMaker.Toolbar("M", FnKeys("1001"))
         Assert.Equal("Authorised", objMaker.Cell("sbRecStatus"))
         objMaker.Toolbar("C", "TTNPremAmount", "30000")
-        objMaker.Toolbar("L")
-        objChecker.Toolbar("L")
+        objMaker.Toolbar("Z")
+        objChecker.Toolbar("Z")
         objChecker.Toolbar("U", FnKeys("1001"))
         Assert.Equal("Y", objChecker.Cell("sbRecModifiedStatus"))
         objChecker.Toolbar("A")
-        objChecker.Toolbar("L")
+        objChecker.Toolbar("Z")
         objChecker.Toolbar("H", FnKeys("1001"))
         Assert.Equal("History", objChecker.Cell("sbRecStatus"))
         Assert.Equal("25000", objChecker.Value("TTNPremAmount"))
@@ -83,17 +83,17 @@ Public Class InstanceEntTests
         objMaker.Toolbar("N", FnKeys("1002"))
         objMaker.Toolbar("F", "TXTPolicyID", "POL02", "TTNPremAmount", "1200")
         Assert.Contains("draft is saved", objMaker.Message())
-        objMaker.Toolbar("L")
+        objMaker.Toolbar("Z")
         objMaker.Toolbar("G", FnKeys("1002"))
         Assert.Equal("POL02", objMaker.Value("TXTPolicyID"))
         objMaker.Toolbar("C", "TTNDurationYrs", "5", "CBOPremFreq", "M")
         Assert.Contains("waits for authorisation", objMaker.Message())
-        objMaker.Toolbar("L")
+        objMaker.Toolbar("Z")
 
         Dim objChecker As WebSession = FnOpen("CHECKER1")
         objChecker.Toolbar("U", FnKeys("1002"))
         objChecker.Toolbar("A")
-        objChecker.Toolbar("L")
+        objChecker.Toolbar("Z")
         objChecker.Toolbar("M", FnKeys("1002"))
         objChecker.Toolbar("P")
         Dim StrReport As String = Text.RegularExpressions.Regex.Match(objChecker.Page, "window.open\('([^']*)'").Groups(1).Value
@@ -101,18 +101,18 @@ Public Class InstanceEntTests
 
         ' A rejected change leaves the authorised version.
         objChecker.Toolbar("C", "TTNPremAmount", "9999")
-        objChecker.Toolbar("L")
+        objChecker.Toolbar("Z")
         objMaker.Toolbar("U", FnKeys("1002"))
         objMaker.Toolbar("R")
         Assert.Contains("rejected", objMaker.Message())
-        objMaker.Toolbar("L")
+        objMaker.Toolbar("Z")
         objMaker.Toolbar("M", FnKeys("1002"))
         Assert.Equal("1200", objMaker.Value("TTNPremAmount"))
 
         objMaker.Toolbar("Z")
         objMaker.Toolbar("D", FnKeys("1002"))
         Assert.Contains("deleted", objMaker.Message())
-        objMaker.Toolbar("L")
+        objMaker.Toolbar("Z")
         objMaker.Toolbar("M", FnKeys("1002"))
         Assert.Contains("No record exists", objMaker.Message())
     End Sub

@@ -56,9 +56,9 @@ function FnDispMsg(errXml, a, b, btnType, title, modal, defFocus, defEvent, expM
     FnPost('btnHdnErrMsg');
 }
 
-// After a successful toolbar action the entry is cleared for the next one.
+// After a successful toolbar action the entry is cancelled (Z): cleared, keys open for the next one.
 function FnAfterTBaction(scrType) {
-    FnSetVal('ToolTxt', 'L');
+    FnSetVal('ToolTxt', 'Z');
     FnPost('btnToolHidden');
 }
 
