@@ -71,12 +71,18 @@ Public MustInherit Class OM_Base
         Return dtTbl.Rows(0)
     End Function
 
-    ''' <summary>A field of the dataset by column name, whichever table holds it ("" for DBNull).</summary>
-    Protected Function FnFld(ByVal StrCol As String) As String
+    ''' <summary>A field of the dataset by column name, whichever table holds it (DBNull where none does).</summary>
+    Protected Function FnFldObj(ByVal StrCol As String) As Object
         For Each dtTbl As DataTable In dsFlds.Tables
-            If dtTbl.Columns.Contains(StrCol) Then Return Trim(If(IsDBNull(FnRow(dtTbl.TableName)(StrCol)), "", CStr(FnRow(dtTbl.TableName)(StrCol))))
+            If dtTbl.Columns.Contains(StrCol) Then Return FnRow(dtTbl.TableName)(StrCol)
         Next
-        Return ""
+        Return DBNull.Value
+    End Function
+
+    ''' <summary>A field of the dataset as trimmed text ("" for DBNull).</summary>
+    Protected Function FnFld(ByVal StrCol As String) As String
+        Dim objVal As Object = FnFldObj(StrCol)
+        Return If(IsDBNull(objVal), "", Trim(CStr(objVal)))
     End Function
 
     Protected Sub FnSetFld(ByVal StrCol As String, ByVal objValue As Object)
@@ -130,12 +136,7 @@ Public MustInherit Class OM_Base
                 Case "MakeDt" : lstValues.Add(FnEnt("evDateTime"))
                 Case "ModifiedStatus" : lstValues.Add(If(StrKind = "U" And FnExists("A"), "Y", "N"))
                 Case "CheckerId", "ChkDt" : lstValues.Add(DBNull.Value)
-                Case Else
-                    Dim objVal As Object = DBNull.Value
-                    For Each dtTbl As DataTable In dsFlds.Tables
-                        If dtTbl.Columns.Contains(StrCol) Then objVal = FnRow(dtTbl.TableName)(StrCol) : Exit For
-                    Next
-                    lstValues.Add(objVal)
+                Case Else : lstValues.Add(FnFldObj(StrCol))
             End Select
         Next
         Dim lstParams As New List(Of String)
@@ -264,11 +265,16 @@ Public MustInherit Class OM_Base
     End Function
 
     ''' <summary>The entry's defaults: the business date.</summary>
-    Public Overridable Function FnInitPage(ByVal StrXml As String, ByVal blnAllowOverride As Boolean) As String()
+    Public Function FnInitPage(ByVal StrXml As String, ByVal blnAllowOverride As Boolean) As String()
         FnParse(StrXml)
-        FnSetFld("HdnBusnsDt", FnEnt("evBusnsDt"))
+        FnSetDefaults()
         Return FnReply("-1")
     End Function
+
+    ''' <summary>Sets the entry's defaults in the dataset: the business date.</summary>
+    Protected Overridable Sub FnSetDefaults()
+        FnSetFld("HdnBusnsDt", FnEnt("evBusnsDt"))
+    End Sub
 
     ''' <summary>
     ''' Writes the record (its fields and grid rows) as an HTML page under Reports/ and returns its address.

@@ -126,12 +126,10 @@ Public Class OM_INSInstanceEnt
 #End Region
 
     ''' <summary>The entry's defaults: the business date, also as the policy's start date.</summary>
-    Public Overrides Function FnInitPage(ByVal StrXml As String, ByVal blnAllowOverride As Boolean) As String()
-        FnParse(StrXml)
-        FnSetFld("HdnBusnsDt", FnEnt("evBusnsDt"))
+    Protected Overrides Sub FnSetDefaults()
+        MyBase.FnSetDefaults()
         If FnFld("InsStDt") = "" Then FnSetFld("InsStDt", FnEnt("evBusnsDt"))
-        Return FnReply("-1")
-    End Function
+    End Sub
 
     ''' <summary>The lists of the drop-downs ("premium", "Title") as a dataset's XML: text, value.</summary>
     Public Function FnRtnListItem(ByVal StrPurpose As String, ByVal StrXml As String) As String
