@@ -140,6 +140,13 @@ Partial Public Class UL_INS_InstanceEnt_Add
                 If Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
                     ProcViewPgOpenAction()
                 End If
+                ' A toolbar action handed over by the view page (<screen>CALLED) is replayed here
+                ' the way a parent's toolbar action (<screen>PrntTlBarAXN) is.
+                Dim strCalled As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "CALLED")
+                If Session("BtnTriggered") Is Nothing And Len(strCalled) = 1 Then
+                    Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = strCalled
+                    Session("BtnTriggered") = "BtnParent"
+                End If
 
                 ' BtnTriggered is set by a button handler on the previous request. It is removed
                 ' before it is acted on, so it runs only once.

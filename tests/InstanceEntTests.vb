@@ -174,4 +174,33 @@ Public Class InstanceEntTests
         Assert.Contains("Error", objWeb.Page)
         Assert.Contains("Object reference not set", objWeb.Page)
     End Sub
+
+    <Fact>
+    Public Sub ViewShowsThePolicyAndModifyTakesItBackToTheEntry()
+        Dim objWeb As WebSession = FnOpen("MAKER1")
+        objWeb.Toolbar("V", FnKeys("1999"))
+        Assert.Contains("<VALIDATIONS />", objWeb.Message())
+        Assert.Contains("UL_INS_InstanceEnt_Add.aspx", objWeb.Url)
+        objWeb.Toolbar("Z")
+        FnAddPolicy(objWeb, "1004")
+
+        objWeb.Toolbar("V", FnKeys("1004"))
+        Assert.Contains("UL_INS_InstanceEnt_View.aspx", objWeb.Url)
+        Assert.Equal("Unauthorised", objWeb.Cell("sbRecStatus"))
+        Assert.Equal("Endowment Life Plan", objWeb.Value("DVLBPolicyID"))
+        Assert.Equal("25000", objWeb.Value("VLBPremAmount"))
+        Assert.Equal("14/12/2036", objWeb.Value("VLBInsExpDt"))
+        Assert.Equal("Ruwan Jayasinghe", objWeb.Value("DVLBAgentID"))
+        Assert.Contains("<NominID>N02</NominID>", objWeb.Value("GRDNomineeDetails$XML"))
+
+        objWeb.Toolbar("M")
+        Assert.Contains("UL_INS_InstanceEnt_Add.aspx", objWeb.Url)
+        Assert.Equal("M", objWeb.Value("ToolTxt"))
+        Assert.Equal("POL01", objWeb.Value("TXTPolicyID"))
+        objWeb.Toolbar("C", "TTNPremAmount", "26000")
+        Assert.Contains("waits for authorisation", objWeb.Message())
+        objWeb.Toolbar("Z")
+        objWeb.Toolbar("U", FnKeys("1004"))
+        Assert.Equal("26000", objWeb.Value("TTNPremAmount"))
+    End Sub
 End Class

@@ -35,20 +35,23 @@ Public Class WebSession
         Return FnSend(StrBase & StrPath, Nothing)
     End Function
 
-    Public Function Fields() As Dictionary(Of String, String)
+    ''' <summary>The form's fields; those a browser posts leave out the disabled ones.</summary>
+    Public Function Fields(Optional ByVal blnPosted As Boolean = False) As Dictionary(Of String, String)
         Dim dicFields As New Dictionary(Of String, String)
         For Each objMatch As Match In Regex.Matches(Page, "<input((?:[^>""]|""[^""]*"")*)>")
             Dim StrAttrs As String = objMatch.Groups(1).Value
             Dim StrName As String = Regex.Match(StrAttrs, "name=""([^""]*)""").Groups(1).Value
             Dim StrType As String = Regex.Match(StrAttrs, "type=""([^""]*)""").Groups(1).Value
-            If StrName = "" Or StrType = "button" Or StrType = "submit" Or (StrType = "checkbox" And Not StrAttrs.Contains("checked")) Then Continue For
+            If StrName = "" Or StrType = "button" Or StrType = "submit" Or (StrType = "checkbox" And Not StrAttrs.Contains("checked")) Or (blnPosted And StrAttrs.Contains("disabled=")) Then Continue For
             dicFields(WebUtility.HtmlDecode(StrName)) = WebUtility.HtmlDecode(Regex.Match(StrAttrs, "value=""([^""]*)""").Groups(1).Value)
         Next
-        For Each objMatch As Match In Regex.Matches(Page, "<textarea[^>]*name=""([^""]*)""[^>]*>(.*?)</textarea>", RegexOptions.Singleline)
-            dicFields(objMatch.Groups(1).Value) = WebUtility.HtmlDecode(objMatch.Groups(2).Value).TrimStart(vbCr, vbLf)
+        For Each objMatch As Match In Regex.Matches(Page, "<textarea[^>]*name=""([^""]*)""([^>]*)>(.*?)</textarea>", RegexOptions.Singleline)
+            If blnPosted And objMatch.Groups(2).Value.Contains("disabled=") Then Continue For
+            dicFields(objMatch.Groups(1).Value) = WebUtility.HtmlDecode(objMatch.Groups(3).Value).TrimStart(vbCr, vbLf)
         Next
-        For Each objMatch As Match In Regex.Matches(Page, "<select[^>]*name=""([^""]*)""[^>]*>(.*?)</select>", RegexOptions.Singleline)
-            Dim objSel As Match = Regex.Match(objMatch.Groups(2).Value, "<option selected=""selected"" value=""([^""]*)""")
+        For Each objMatch As Match In Regex.Matches(Page, "<select[^>]*name=""([^""]*)""([^>]*)>(.*?)</select>", RegexOptions.Singleline)
+            If blnPosted And objMatch.Groups(2).Value.Contains("disabled=") Then Continue For
+            Dim objSel As Match = Regex.Match(objMatch.Groups(3).Value, "<option selected=""selected"" value=""([^""]*)""")
             dicFields(objMatch.Groups(1).Value) = WebUtility.HtmlDecode(objSel.Groups(1).Value)
         Next
         Return dicFields
@@ -72,7 +75,7 @@ Public Class WebSession
 
     ''' <summary>Posts the form as the button StrTarget does, with the fields given as name, value pairs.</summary>
     Public Function Post(ByVal StrTarget As String, ByVal ParamArray ArrValues() As String) As String
-        Dim dicFields As Dictionary(Of String, String) = Fields()
+        Dim dicFields As Dictionary(Of String, String) = Fields(True)
         dicFields("__EVENTTARGET") = StrTarget
         dicFields("__EVENTARGUMENT") = ""
         For IntLoop As Integer = 0 To ArrValues.Length - 2 Step 2

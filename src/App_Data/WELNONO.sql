@@ -60,6 +60,8 @@ INSERT INTO CIF_tCusMst VALUES ('BR01', 'C1003', 'Sunil Fernando');
 INSERT INTO DEP_tAcctMst VALUES ('BR01', 'SB', '1001', 'Nimal Perera - Savings', 'BR01', 'C1001');
 INSERT INTO DEP_tAcctMst VALUES ('BR01', 'SB', '1002', 'Kamala Silva - Savings', 'BR01', 'C1002');
 INSERT INTO DEP_tAcctMst VALUES ('BR01', 'SB', '1003', 'Sunil Fernando - Savings', 'BR01', 'C1003');
+INSERT INTO DEP_tAcctMst VALUES ('BR01', 'SB', '1004', 'Nimal Perera - Second Savings', 'BR01', 'C1001');
+INSERT INTO DEP_tAcctMst VALUES ('BR01', 'SB', '1005', 'Kamala Silva - Second Savings', 'BR01', 'C1002');
 INSERT INTO DEP_tAcctMst VALUES ('BR01', 'LN', '2001', 'Sunil Fernando - Housing Loan', 'BR01', 'C1003');
 INSERT INTO DEP_tApplntNomneeDetl VALUES ('N01', 'BR01', 'MRS', 'K', 'Perera');
 INSERT INTO DEP_tApplntNomneeDetl VALUES ('N02', 'BR01', 'MR', 'A', 'Perera');
