@@ -365,7 +365,7 @@ Partial Public Class UL_INS_CommsnDetls_Add
             AsgnEntColintoStorage()
             AsgnDsfldsintoSession()
             ViewState("DoLdCMenu") = "Y"
-            If IsChildPage() = True Then
+            If IsChildPage = True Then
                 ' Redirect is called with False, so the response is not ended and the rest of the
                 ' request still runs. Entity values and dsFlds are stored first so the opened page
                 ' can read them from session.

@@ -366,7 +366,7 @@ Partial Class UL_INS_CommsnDetls_Add
             Dim xDoc As New XmlDocument
             xDoc.XmlResolver = Nothing
             xDoc.LoadXml(XMLStr)
-            Dim childnode As Xml.XmlElement = xDoc.GetElementsByTagName(TagName).Item(0)
+            Dim childnode As System.Xml.XmlElement = xDoc.GetElementsByTagName(TagName).Item(0)
             ' The new content is always the current MSGVALUE text followed by value, whatever
             ' TagName is. With TagName "MSGVALUE" this appends. Assigning InnerXml parses value as
             ' markup.

@@ -179,9 +179,9 @@ Partial Public Class UL_INS_CommsnDetls_Add
     Dim blnHasChildPage As Boolean = False
     ''' <summary>
     ''' Both page names are plain literals, so renaming either .aspx file means updating these
-    ''' values by hand. StrAddPageName names this page itself.
+    ''' values by hand. Both name this page itself, whose view mode (ProcViewPgOpenAction) shows a record.
     ''' </summary>
-    Dim StrOpenPageName As String = "UL_INS_CommsnDetls_View.aspx"
+    Dim StrOpenPageName As String = "UL_INS_CommsnDetls_Add.aspx"
     Dim StrAddPageName As String = "UL_INS_CommsnDetls_Add.aspx"
 	#End Region
 

@@ -23,6 +23,11 @@ CREATE TABLE INS_tInstEnt (BrID TEXT, PrdID TEXT, AcctID TEXT, RecKind TEXT, Cus
   AreaCd TEXT, Loantype TEXT, LoanAcctNo TEXT, AccountDet TEXT, IfExist TEXT, ModifiedStatus TEXT, MakerId TEXT, MakeDt TEXT, CheckerId TEXT, ChkDt TEXT,
   PRIMARY KEY (BrID, PrdID, AcctID, RecKind));
 CREATE TABLE DEP_tAcctNominLnk (BrID TEXT, PrdID TEXT, AcctID TEXT, RecKind TEXT, SlNo INTEGER, NominID TEXT, NominReln TEXT, NomBrID TEXT);
+-- Commissions: RecKind as for the policy records; the rows are the payments (amount and cheque).
+CREATE TABLE INS_tCommsnDetls (BrID TEXT, PrdID TEXT, AcctID TEXT, RecKind TEXT, BusnsDt TEXT, CommAmt REAL, Remarks TEXT, LstPremDt TEXT, LstPremAmt REAL,
+  InsCmpID TEXT, ChqNo TEXT, ChqDt TEXT, DisbToBr TEXT, DisbDt TEXT, ModifiedStatus TEXT, MakerId TEXT, MakeDt TEXT, CheckerId TEXT, ChkDt TEXT,
+  PRIMARY KEY (BrID, PrdID, AcctID, RecKind));
+CREATE TABLE INS_tCommsnRows (BrID TEXT, PrdID TEXT, AcctID TEXT, RecKind TEXT, SlNo INTEGER, CommAmt REAL, ChqNo TEXT, ChqDt TEXT);
 
 INSERT INTO SAM_tBrMst VALUES ('BR01', 'Head Office Branch', 'Welnono Bank', '2026-12-14', 'LKR', 'EN', 'Welnono Bank PLC', 'Core Banking - Insurance');
 INSERT INTO SAM_tBrMst VALUES ('BR02', 'City Branch', 'Welnono Bank', '2026-12-14', 'LKR', 'EN', 'Welnono Bank PLC', 'Core Banking - Insurance');

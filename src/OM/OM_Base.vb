@@ -95,6 +95,36 @@ Public MustInherit Class OM_Base
     Protected Function FnLookup(ByVal StrSql As String, ByVal ParamArray ArrParams() As Object) As String
         Return CStr(If(ObjWELNONO.FnExecuteScalar(StrSql, ArrParams), ""))
     End Function
+
+    Protected Shared Function FnXmlVal(ByVal XRow As XmlNode, ByVal StrName As String) As String
+        Dim XNode As XmlNode = XRow.SelectSingleNode(StrName)
+        Return If(XNode Is Nothing, "", XNode.InnerText)
+    End Function
+
+    ''' <summary>A grid's rows as its XML (ROWS of ROW, a column an element), "" for none.</summary>
+    Protected Shared Function FnGridXml(ByVal dtRows As DataTable) As String
+        If dtRows.Rows.Count = 0 Then Return ""
+        Dim XDoc As New XmlDocument
+        XDoc.AppendChild(XDoc.CreateElement("ROWS"))
+        For Each drRow As DataRow In dtRows.Rows
+            Dim XRow As XmlNode = XDoc.DocumentElement.AppendChild(XDoc.CreateElement("ROW"))
+            For Each dcCol As DataColumn In dtRows.Columns
+                XRow.AppendChild(XDoc.CreateElement(dcCol.ColumnName)).InnerText = If(IsDBNull(drRow(dcCol)), "", CStr(drRow(dcCol)))
+            Next
+        Next
+        Return XDoc.OuterXml
+    End Function
+
+    Protected Function FnBrName(ByVal StrBrId As String) As String
+        Return FnLookup("SELECT BrName FROM SAM_tBrMst WHERE BrId=@p0", StrBrId)
+    End Function
+
+    ''' <summary>The descriptions of the keys: branch, product and account.</summary>
+    Protected Sub FnFillKeyDescriptions()
+        FnSetFld("DBrID", FnBrName(FnFld("BrID")))
+        FnSetFld("DPrdID", FnLookup("SELECT PrdName FROM DEP_tPrdMst WHERE PrdID=@p0", FnFld("PrdID")))
+        FnSetFld("DAcctID", FnLookup("SELECT AcctLName FROM DEP_tAcctMst WHERE BrID=@p0 AND PrdID=@p1 AND AcctID=@p2", FnFld("BrID"), FnFld("PrdID"), FnFld("AcctID")))
+    End Sub
 #End Region
 
 #Region "Record versions"

@@ -13,14 +13,8 @@ Public Class OM_INSInstanceEnt
         End Get
     End Property
 
-    Private Function FnBrName(ByVal StrBrId As String) As String
-        Return FnLookup("SELECT BrName FROM SAM_tBrMst WHERE BrId=@p0", StrBrId)
-    End Function
-
     Protected Overrides Sub FnFillDescriptions()
-        FnSetFld("DBrID", FnBrName(FnFld("BrID")))
-        FnSetFld("DPrdID", FnLookup("SELECT PrdName FROM DEP_tPrdMst WHERE PrdID=@p0", FnFld("PrdID")))
-        FnSetFld("DAcctID", FnLookup("SELECT AcctLName FROM DEP_tAcctMst WHERE BrID=@p0 AND PrdID=@p1 AND AcctID=@p2", FnFld("BrID"), FnFld("PrdID"), FnFld("AcctID")))
+        FnFillKeyDescriptions()
         FnSetFld("DCusBrID", FnBrName(FnFld("CusBrID")))
         FnSetFld("DCusID", FnLookup("SELECT CusName FROM CIF_tCusMst WHERE CusID=@p0", FnFld("CusID")))
         FnSetFld("DPolicyID", FnLookup("SELECT PolicyDescr FROM INS_tPolicyMst WHERE PolicyID=@p0", FnFld("PolicyID")))
@@ -88,11 +82,6 @@ Public Class OM_INSInstanceEnt
         Next
     End Sub
 
-    Private Shared Function FnXmlVal(ByVal XRow As XmlNode, ByVal StrName As String) As String
-        Dim XNode As XmlNode = XRow.SelectSingleNode(StrName)
-        Return If(XNode Is Nothing, "", XNode.InnerText)
-    End Function
-
     Protected Overrides Sub FnLoadDetails(ByVal StrKind As String)
         FnSetCusAddress(FnLookup("SELECT Address FROM SAM_tAddDetl WHERE RefType='INSCUS' AND RefID=@p0 AND RecKind=@p1", FnKeyString(), StrKind))
         Dim ArrKeys() As String = FnKeys()
@@ -100,15 +89,7 @@ Public Class OM_INSInstanceEnt
             "FROM DEP_tAcctNominLnk l LEFT JOIN DEP_tApplntNomneeDetl n ON n.NominID = l.NominID " &
             "LEFT JOIN SAM_tAddDetl a ON a.RefType='INSNOM' AND a.RefID=@p4 AND a.RecKind=l.RecKind AND a.SlNo=l.SlNo " &
             "WHERE l.BrID=@p0 AND l.PrdID=@p1 AND l.AcctID=@p2 AND l.RecKind=@p3 ORDER BY l.SlNo", ArrKeys(0), ArrKeys(1), ArrKeys(2), StrKind, FnKeyString())
-        Dim XDoc As New XmlDocument
-        XDoc.AppendChild(XDoc.CreateElement("ROWS"))
-        For Each drNom As DataRow In dtNom.Rows
-            Dim XRow As XmlNode = XDoc.DocumentElement.AppendChild(XDoc.CreateElement("ROW"))
-            For Each dcCol As DataColumn In dtNom.Columns
-                XRow.AppendChild(XDoc.CreateElement(dcCol.ColumnName)).InnerText = If(IsDBNull(drNom(dcCol)), "", CStr(drNom(dcCol)))
-            Next
-        Next
-        FnSetFld("NomineeDetails_GrdXml", If(dtNom.Rows.Count = 0, "", XDoc.OuterXml))
+        FnSetFld("NomineeDetails_GrdXml", FnGridXml(dtNom))
         FnSetFld("NomineeDetails_GridRecCnt", dtNom.Rows.Count)
         FnSetFld("NomineeDetails_DelRows", "")
     End Sub
