@@ -9,7 +9,7 @@ End Class
 <Collection("Site")>
 Public Class InstanceEntTests
     Private ReadOnly objSite As SiteFixture
-    Private Const StrPage As String = "/UL_INS_InstanceEnt_Add.aspx?ACR=NMDVZLFGCARUHP&MID=M101&SCR=INSINSTENT&MPT=Main"
+    Friend Const StrPage As String = "/UL_INS_InstanceEnt_Add.aspx?ACR=NMDVZLFGCARUHP&MID=M101&SCR=INSINSTENT&MPT=Main"
     Private Const StrNominees As String = "<ROWS><ROW><NominID>N01</NominID><NominReln>Wife</NominReln><Title>MRS</Title><Initial>K</Initial><ApplnLName>Perera</ApplnLName><BrId_SAM_tBrMst>BR01</BrId_SAM_tBrMst><NomAdd>&lt;ADDRESS&gt;&lt;ADDR&gt;&lt;Line1&gt;12 Lake Road&lt;/Line1&gt;&lt;/ADDR&gt;&lt;/ADDRESS&gt;</NomAdd></ROW>" &
         "<ROW><NominID>N02</NominID><NominReln>Son</NominReln><Title>MR</Title><Initial>A</Initial><ApplnLName>Perera</ApplnLName><BrId_SAM_tBrMst>BR01</BrId_SAM_tBrMst><NomAdd>&lt;ADDRESS&gt;&lt;ADDR&gt;&lt;Line1&gt;7 Station Road&lt;/Line1&gt;&lt;/ADDR&gt;&lt;/ADDRESS&gt;</NomAdd></ROW></ROWS>"
 
@@ -24,12 +24,12 @@ Public Class InstanceEntTests
         Return objWeb
     End Function
 
-    Private Shared Function FnKeys(ByVal StrAcct As String, Optional ByVal StrPrd As String = "SB") As String()
+    Friend Shared Function FnKeys(ByVal StrAcct As String, Optional ByVal StrPrd As String = "SB") As String()
         Return {"TXTBrID", "BR01", "TXTPrdID", StrPrd, "TXTAcctID", StrAcct}
     End Function
 
     ''' <summary>N with the policy and two nominees, then C: the entry waits for authorisation.</summary>
-    Private Sub FnAddPolicy(ByVal objWeb As WebSession, ByVal StrAcct As String, Optional ByVal StrPrd As String = "SB")
+    Friend Shared Sub FnAddPolicy(ByVal objWeb As WebSession, ByVal StrAcct As String, Optional ByVal StrPrd As String = "SB")
         objWeb.Toolbar("N", FnKeys(StrAcct, StrPrd))
         Assert.Equal("", objWeb.Message())
         objWeb.Toolbar("C", "TXTPolicyID", "POL01", "TTNDurationYrs", "10", "CBOPremFreq", "Y", "TTNSumAssured", "500000",
