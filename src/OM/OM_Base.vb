@@ -194,16 +194,24 @@ Public MustInherit Class OM_Base
         Return True
     End Function
 
-    Protected Sub FnDeleteVersion(ByVal StrKind As String)
+    ''' <summary>Moves the record's rows of a table keyed by branch, product, account and RecKind to another kind; StrTo "" deletes them.</summary>
+    Protected Sub FnMoveRows(ByVal StrTable As String, ByVal StrFrom As String, ByVal StrTo As String)
         Dim ArrKeys() As String = FnKeys()
-        ObjWELNONO.FnExecuteNonQuery("DELETE FROM " & MainTable & " WHERE BrID=@p0 AND PrdID=@p1 AND AcctID=@p2 AND RecKind=@p3", ArrKeys(0), ArrKeys(1), ArrKeys(2), StrKind)
+        If StrTo = "" Then
+            ObjWELNONO.FnExecuteNonQuery("DELETE FROM " & StrTable & " WHERE BrID=@p0 AND PrdID=@p1 AND AcctID=@p2 AND RecKind=@p3", ArrKeys(0), ArrKeys(1), ArrKeys(2), StrFrom)
+        Else
+            ObjWELNONO.FnExecuteNonQuery("UPDATE " & StrTable & " SET RecKind=@p4 WHERE BrID=@p0 AND PrdID=@p1 AND AcctID=@p2 AND RecKind=@p3", ArrKeys(0), ArrKeys(1), ArrKeys(2), StrFrom, StrTo)
+        End If
+    End Sub
+
+    Protected Sub FnDeleteVersion(ByVal StrKind As String)
+        FnMoveRows(MainTable, StrKind, "")
         FnMoveDetails(StrKind, "")
     End Sub
 
     Protected Sub FnMoveVersion(ByVal StrFrom As String, ByVal StrTo As String)
         FnDeleteVersion(StrTo)
-        Dim ArrKeys() As String = FnKeys()
-        ObjWELNONO.FnExecuteNonQuery("UPDATE " & MainTable & " SET RecKind=@p4 WHERE BrID=@p0 AND PrdID=@p1 AND AcctID=@p2 AND RecKind=@p3", ArrKeys(0), ArrKeys(1), ArrKeys(2), StrFrom, StrTo)
+        FnMoveRows(MainTable, StrFrom, StrTo)
         FnMoveDetails(StrFrom, StrTo)
     End Sub
 #End Region

@@ -85,12 +85,7 @@ Namespace OM_Insurance
         End Sub
 
         Protected Overrides Sub FnMoveDetails(ByVal StrFrom As String, ByVal StrTo As String)
-            Dim ArrKeys() As String = FnKeys()
-            If StrTo = "" Then
-                ObjWELNONO.FnExecuteNonQuery("DELETE FROM INS_tCommsnRows WHERE BrID=@p0 AND PrdID=@p1 AND AcctID=@p2 AND RecKind=@p3", ArrKeys(0), ArrKeys(1), ArrKeys(2), StrFrom)
-            Else
-                ObjWELNONO.FnExecuteNonQuery("UPDATE INS_tCommsnRows SET RecKind=@p4 WHERE BrID=@p0 AND PrdID=@p1 AND AcctID=@p2 AND RecKind=@p3", ArrKeys(0), ArrKeys(1), ArrKeys(2), StrFrom, StrTo)
-            End If
+            FnMoveRows("INS_tCommsnRows", StrFrom, StrTo)
         End Sub
 #End Region
 

@@ -95,12 +95,10 @@ Public Class OM_INSInstanceEnt
     End Sub
 
     Protected Overrides Sub FnMoveDetails(ByVal StrFrom As String, ByVal StrTo As String)
-        Dim ArrKeys() As String = FnKeys()
+        FnMoveRows("DEP_tAcctNominLnk", StrFrom, StrTo)
         If StrTo = "" Then
-            ObjWELNONO.FnExecuteNonQuery("DELETE FROM DEP_tAcctNominLnk WHERE BrID=@p0 AND PrdID=@p1 AND AcctID=@p2 AND RecKind=@p3", ArrKeys(0), ArrKeys(1), ArrKeys(2), StrFrom)
             ObjWELNONO.FnExecuteNonQuery("DELETE FROM SAM_tAddDetl WHERE RefType IN ('INSCUS', 'INSNOM') AND RefID=@p0 AND RecKind=@p1", FnKeyString(), StrFrom)
         Else
-            ObjWELNONO.FnExecuteNonQuery("UPDATE DEP_tAcctNominLnk SET RecKind=@p4 WHERE BrID=@p0 AND PrdID=@p1 AND AcctID=@p2 AND RecKind=@p3", ArrKeys(0), ArrKeys(1), ArrKeys(2), StrFrom, StrTo)
             ObjWELNONO.FnExecuteNonQuery("UPDATE SAM_tAddDetl SET RecKind=@p2 WHERE RefType IN ('INSCUS', 'INSNOM') AND RefID=@p0 AND RecKind=@p1", FnKeyString(), StrFrom, StrTo)
         End If
     End Sub
