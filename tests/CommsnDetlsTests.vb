@@ -16,17 +16,12 @@ Public Class CommsnDetlsTests
     End Sub
 
     Private Function FnOpen(ByVal StrUsrId As String) As WebSession
-        Dim objWeb As New WebSession(objSite.BaseUrl)
-        objWeb.SignIn(StrUsrId)
-        objWeb.GetPage(StrPage)
-        Return objWeb
+        Return WebSession.FnOpen(objSite.BaseUrl, StrUsrId, StrPage)
     End Function
 
     <Fact>
     Public Sub CommissionOfAPolicyAccountGoesThroughItsCycle()
-        Dim objMaker As New WebSession(objSite.BaseUrl)
-        objMaker.SignIn("MAKER1")
-        objMaker.GetPage(InstanceEntTests.StrPage)
+        Dim objMaker As WebSession = WebSession.FnOpen(objSite.BaseUrl, "MAKER1", InstanceEntTests.StrPage)
         InstanceEntTests.FnAddPolicy(objMaker, "1005")
         objMaker.GetPage(StrPage)
         Assert.Equal("14/12/2026", objMaker.Value("HDNBusnsDate"))
@@ -118,13 +113,6 @@ Public Class CommsnDetlsRuleTests
         Call New clsWELNONO().FnExecuteNonQuery("INSERT INTO INS_tInstEnt (BrID, PrdID, AcctID, RecKind, PolicyID, PremFreq, SumAssured, PremAmount) VALUES ('BR01', 'SB', '1001', 'A', 'POL02', 'M', 90000, 1200)")
     End Sub
 
-    Private Shared Function FnEntity(ByVal StrName As String, ByVal StrValue As String) As Collection
-        Dim objCol As New Collection
-        objCol.Add(StrValue, "INNERTEXT")
-        objCol.Add(StrName, "NAME")
-        Return objCol
-    End Function
-
     ''' <summary>Sends a commission of the account to FnSetToDB (or FnFetchFrmDB) under the tag; the reply's code, message and dataset.</summary>
     Private Function FnSend(ByVal StrTag As String, ByVal StrAcct As String, ByVal StrCmp As String, ByVal StrRows As String, ByRef dsBack As DataSet, ByRef StrErr As String) As String
         Dim dsFlds As New DataSet("DETAIL")
@@ -138,8 +126,10 @@ Public Class CommsnDetlsRuleTests
         dtControl.Columns.Add("GrdCommsn_GridRecCnt", GetType(Int32))
         dtControl.Rows.Add(StrRows, 0)
         objOM.ScrXmlSchema = dsFlds.GetXmlSchema()
-        Dim ColnEntVar() As Collection = {FnEntity("evOprtnTag", StrTag), FnEntity("evUsrId", "MAKER1"), FnEntity("evDateTime", "14/12/2026  10:00"), FnEntity("evUsrBrwLang", "EN"),
-            FnEntity("evRecStatus", ""), FnEntity("evRecModifiedStatus", ""), FnEntity("evModifiedBy", ""), FnEntity("evModifiedDate", "")}
+        Dim ColnEntVar() As Collection = {FrameworkTests.FnEntity("evOprtnTag", StrTag), FrameworkTests.FnEntity("evUsrId", "MAKER1"),
+            FrameworkTests.FnEntity("evDateTime", "14/12/2026  10:00"), FrameworkTests.FnEntity("evUsrBrwLang", "EN"),
+            FrameworkTests.FnEntity("evRecStatus", ""), FrameworkTests.FnEntity("evRecModifiedStatus", ""),
+            FrameworkTests.FnEntity("evModifiedBy", ""), FrameworkTests.FnEntity("evModifiedDate", "")}
         Dim StrRequest As String = objMsg.FuncSetXMLString(ColnEntVar, dsFlds, "<ERRMSG></ERRMSG>")
         Dim ArrReply() As String = If(StrTag = "U", objOM.FnFetchFrmDB(StrRequest, False), objOM.FnSetToDB(StrRequest, False))
         objMsg.FuncGetXMLString(ArrReply(1), ColnEntVar, dsBack, StrErr, objOM.ScrXmlSchema)

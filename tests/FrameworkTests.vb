@@ -7,7 +7,7 @@ Public Class FrameworkTests
         FnUseFreshDb()
     End Sub
 
-    Private Shared Function FnEntity(ByVal StrName As String, ByVal StrValue As String) As Collection
+    Friend Shared Function FnEntity(ByVal StrName As String, ByVal StrValue As String) As Collection
         Dim objCol As New Collection
         objCol.Add(StrValue, "INNERTEXT")
         objCol.Add(StrName, "NAME")

@@ -18,10 +18,7 @@ Public Class InstanceEntTests
     End Sub
 
     Private Function FnOpen(ByVal StrUsrId As String) As WebSession
-        Dim objWeb As New WebSession(objSite.BaseUrl)
-        objWeb.SignIn(StrUsrId)
-        objWeb.GetPage(StrPage)
-        Return objWeb
+        Return WebSession.FnOpen(objSite.BaseUrl, StrUsrId, StrPage)
     End Function
 
     Friend Shared Function FnKeys(ByVal StrAcct As String, Optional ByVal StrPrd As String = "SB") As String()

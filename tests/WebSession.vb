@@ -95,4 +95,12 @@ Public Class WebSession
         GetPage("/UI_login.aspx")
         Post("", "txtUsrId", StrUsrId, "btnLogin", "Sign in")
     End Sub
+
+    ''' <summary>A new session of the user, signed in, on the page StrPath.</summary>
+    Public Shared Function FnOpen(ByVal StrBaseUrl As String, ByVal StrUsrId As String, ByVal StrPath As String) As WebSession
+        Dim objWeb As New WebSession(StrBaseUrl)
+        objWeb.SignIn(StrUsrId)
+        objWeb.GetPage(StrPath)
+        Return objWeb
+    End Function
 End Class
