@@ -71,7 +71,7 @@ Partial Public Class UL_INS_CommsnDetls_Add
                 objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
                 If Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then ProcViewPgOpenAction()
                 ' A toolbar action handed over from view mode (<screen>CALLED) is replayed the way a
-                ' parent's toolbar action (<screen>PrntTlBarAXN) is.
+                ' parent's toolbar action (<screen>PrntTlBarAXN) is, keeping what the action loaded.
                 Dim strCalled As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "CALLED")
                 If Session("BtnTriggered") Is Nothing And Len(strCalled) = 1 Then
                     Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = strCalled
@@ -94,7 +94,7 @@ Partial Public Class UL_INS_CommsnDetls_Add
                         FnRetriveFromDs()
                         ToolTxt.Value = OPRTN
                         FnToolbarActions(ToolTxt.Value, True)
-                        dsFlds = Session("Dsflds")
+                        If Len(strCalled) <> 1 Then dsFlds = Session("Dsflds")
                         Session.Remove("Dsflds")
                         FnRetriveFromDs()
                     End If

@@ -141,7 +141,8 @@ Partial Public Class UL_INS_InstanceEnt_Add
                     ProcViewPgOpenAction()
                 End If
                 ' A toolbar action handed over by the view page (<screen>CALLED) is replayed here
-                ' the way a parent's toolbar action (<screen>PrntTlBarAXN) is.
+                ' the way a parent's toolbar action (<screen>PrntTlBarAXN) is, but the screen keeps
+                ' what the action loaded or cleared.
                 Dim strCalled As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "CALLED")
                 If Session("BtnTriggered") Is Nothing And Len(strCalled) = 1 Then
                     Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = strCalled
@@ -166,15 +167,15 @@ Partial Public Class UL_INS_InstanceEnt_Add
                         GetEntColFrmStorage()
                         GetDsfldsFrmSession()
                         ' The screen-scoped dataset is placed under the shared "Dsflds" key while
-                        ' the toolbar action runs. It is then loaded into dsFlds and the shared
-                        ' key is removed.
+                        ' the toolbar action runs. It is then loaded into dsFlds (unless the action
+                        ' was handed over) and the shared key is removed.
                         Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
                         FnExecuteTask(False)
                         FnRetriveFromDs()
                         ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
 
                         FnToolbarActions(ToolTxt.Value, True)
-                        dsFlds = Session("Dsflds")
+                        If Len(strCalled) <> 1 Then dsFlds = Session("Dsflds")
                         Session.Remove("Dsflds")
 
                         FnRetriveFromDs()

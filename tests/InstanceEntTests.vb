@@ -173,23 +173,29 @@ Public Class InstanceEntTests
     End Sub
 
     <Fact>
-    Public Sub ViewShowsThePolicyAndModifyTakesItBackToTheEntry()
+    Public Sub ViewShowsThePolicyAndItsToolbarActionsRunOnTheEntry()
         Dim objWeb As WebSession = FnOpen("MAKER1")
         objWeb.Toolbar("V", FnKeys("1999"))
         Assert.Contains("<VALIDATIONS />", objWeb.Message())
         Assert.Contains("UL_INS_InstanceEnt_Add.aspx", objWeb.Url)
         objWeb.Toolbar("Z")
         FnAddPolicy(objWeb, "1004")
+        Dim objChecker As WebSession = FnOpen("CHECKER1")
+        objChecker.Toolbar("U", FnKeys("1004"))
+        objChecker.Toolbar("A")
+        objChecker.Toolbar("Z")
 
         objWeb.Toolbar("V", FnKeys("1004"))
         Assert.Contains("UL_INS_InstanceEnt_View.aspx", objWeb.Url)
-        Assert.Equal("Unauthorised", objWeb.Cell("sbRecStatus"))
+        Assert.Equal("Authorised", objWeb.Cell("sbRecStatus"))
         Assert.Equal("Endowment Life Plan", objWeb.Value("DVLBPolicyID"))
         Assert.Equal("25000", objWeb.Value("VLBPremAmount"))
         Assert.Equal("14/12/2036", objWeb.Value("VLBInsExpDt"))
         Assert.Equal("Ruwan Jayasinghe", objWeb.Value("DVLBAgentID"))
         Assert.Contains("<NominID>N02</NominID>", objWeb.Value("GRDNomineeDetails$XML"))
 
+        ' M lands on the entry in modify mode; after the change is authorised, H from view mode
+        ' shows the earlier version, and D deletes the record.
         objWeb.Toolbar("M")
         Assert.Contains("UL_INS_InstanceEnt_Add.aspx", objWeb.Url)
         Assert.Equal("M", objWeb.Value("ToolTxt"))
@@ -197,7 +203,16 @@ Public Class InstanceEntTests
         objWeb.Toolbar("C", "TTNPremAmount", "26000")
         Assert.Contains("waits for authorisation", objWeb.Message())
         objWeb.Toolbar("Z")
-        objWeb.Toolbar("U", FnKeys("1004"))
-        Assert.Equal("26000", objWeb.Value("TTNPremAmount"))
+        objChecker.Toolbar("U", FnKeys("1004"))
+        objChecker.Toolbar("A")
+        objWeb.Toolbar("V", FnKeys("1004"))
+        Assert.Equal("26000", objWeb.Value("VLBPremAmount"))
+        objWeb.Toolbar("H")
+        Assert.Equal("History", objWeb.Cell("sbRecStatus"))
+        Assert.Equal("25000", objWeb.Value("TTNPremAmount"))
+        objWeb.Toolbar("Z")
+        objWeb.Toolbar("V", FnKeys("1004"))
+        objWeb.Toolbar("D")
+        Assert.Contains("deleted", objWeb.Message())
     End Sub
 End Class
