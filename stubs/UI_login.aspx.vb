@@ -18,6 +18,7 @@ Public Class UI_login
             Return
         End If
         Dim drUsr As DataRow = dtUsr.Rows(0)
+        lblMsg.Text = ""
         Session.Clear()
         Session("evUsrId") = drUsr("UsrId")
         Session("evJobRole") = drUsr("JobRole")

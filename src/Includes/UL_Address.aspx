@@ -6,7 +6,7 @@
     <script type="text/javascript">
         // The address dialog: its argument is {str: address XML, strtag: 'Y' for read-only}; the answer is {str: address XML}.
         var Parts = ['Line1', 'Line2', 'City', 'PinCode'];
-        var Args = window.dialogArguments || (window.opener && window.opener.FnModalDialogArgs) || { str: '', strtag: '' };
+        var Args = window.dialogArguments || window.parent.FnModalDialogArgs || { str: '', strtag: '' };
         function FnLoad() {
             var doc = Args.str ? new DOMParser().parseFromString(Args.str, 'text/xml') : null;
             Parts.forEach(function (p) {
@@ -23,7 +23,11 @@
             Parts.forEach(function (p) { addr.appendChild(doc.createElement(p)).textContent = document.getElementById(p).value; });
             var result = { str: new XMLSerializer().serializeToString(doc) };
             window.returnValue = result;
-            if (window.opener && window.opener.FnModalDialogAnswer) window.opener.FnModalDialogAnswer(result);
+            FnClose(result);
+        }
+        // The answer (none on Close) goes to the showModalDialog stand-in when the page is in its frame.
+        function FnClose(result) {
+            if (window.parent.FnModalDialogAnswer) window.parent.FnModalDialogAnswer(result);
             window.close();
         }
     </script>
@@ -36,6 +40,6 @@
         <tr><td>Postal code</td><td><input type="text" id="PinCode" /></td></tr>
     </table>
     <input type="button" id="btnSave" value="Save" onclick="FnSave()" />
-    <input type="button" id="btnCancel" value="Close" onclick="window.close()" />
+    <input type="button" id="btnCancel" value="Close" onclick="FnClose(null)" />
 </body>
 </html>
