@@ -41,7 +41,7 @@ Partial Public Class UL_INS_CommsnDetls_Add
             blnCancelMode = False
             strErrMsg = HdnErrMsgvalue.Value
 
-            If strErrMsg = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If strErrMsg = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -84,7 +84,7 @@ Partial Public Class UL_INS_CommsnDetls_Add
                     End If
                     If ViewState("IsFromEvent") <> "True" Then
                         If ToolTxt.Value = "C" Then
-                            If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                            If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                                 If strErrMsg = "N" Then
                                     blnCancelMode = True
                                 Else
@@ -169,6 +169,7 @@ Partial Public Class UL_INS_CommsnDetls_Add
     End Sub
 
     Private Sub TXTAcctID_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TXTAcctID.TextChanged
+        If blnMnuRefused Then Exit Sub
         Try
 
 
@@ -322,21 +323,21 @@ Partial Public Class UL_INS_CommsnDetls_Add
             dsTskDefDet = New DataSet
             dsTskDefDet = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
 
-            If dsTskDefDet.Tables.Count > 0 Then
+            If dsTskDefDet.Tables.Count > 0 AndAlso dsTskDefDet.Tables(0).Rows.Count > 0 Then
                 Dim drTskDefDet As DataRow
                 drTskDefDet = dsTskDefDet.Tables(0).Rows(0)
 
                 Dim Strtmp As String
                 Strtmp = HdnPageQryStrVal.Value
 
-                HdnPageQryStrVal.Value = FnChkDBNull(drTskDefDet.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTskDefDet.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTskDefDet.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTskDefDet.Item("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drTskDefDet.Item("MId"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTskDefDet.Item("ScrId"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTskDefDet.Item("MenuPath"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTskDefDet.Item("AccessRights"), "String")
 
                 Dim Link, UpLink, Mtype As String
-                Link = FnChkDBNull(drTskDefDet.Item("link").Trim, "String")
-                Mtype = FnChkDBNull(drTskDefDet.Item("MnuType").Trim, "String")
+                Link = FnChkDBNull(drTskDefDet.Item("link"), "String")
+                Mtype = FnChkDBNull(drTskDefDet.Item("MnuType"), "String")
                 If Mtype = "M" Then
                     UpLink = Link
                 Else
@@ -365,21 +366,21 @@ Partial Public Class UL_INS_CommsnDetls_Add
             dsTskDefDet = New DataSet
             dsTskDefDet = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
 
-            If dsTskDefDet.Tables.Count > 0 Then
+            If dsTskDefDet.Tables.Count > 0 AndAlso dsTskDefDet.Tables(0).Rows.Count > 0 Then
                 Dim drTskDefDet As DataRow
                 drTskDefDet = dsTskDefDet.Tables(0).Rows(0)
 
                 Dim Strtmp As String
                 Strtmp = HdnPageQryStrVal.Value
 
-                HdnPageQryStrVal.Value = FnChkDBNull(drTskDefDet.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTskDefDet.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTskDefDet.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTskDefDet.Item("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drTskDefDet.Item("MId"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTskDefDet.Item("ScrId"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTskDefDet.Item("MenuPath"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTskDefDet.Item("AccessRights"), "String")
 
                 Dim Link, TopLink, Mtype As String
-                Link = FnChkDBNull(drTskDefDet.Item("link").Trim, "String")
-                Mtype = FnChkDBNull(drTskDefDet.Item("MnuType").Trim, "String")
+                Link = FnChkDBNull(drTskDefDet.Item("link"), "String")
+                Mtype = FnChkDBNull(drTskDefDet.Item("MnuType"), "String")
                 If Mtype = "M" Then
                     TopLink = Link
                 Else

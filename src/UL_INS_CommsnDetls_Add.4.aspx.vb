@@ -476,7 +476,7 @@ Partial Public Class UL_INS_CommsnDetls_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim vCStr As String
+        Dim vCStr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
         Try
             Dim NosOfRows, i As Integer
             Dim vCPageCtlName As String

@@ -232,7 +232,7 @@ Partial Class UL_INS_CommsnDetls_Add
             xDoc.LoadXml(StrXML)
             xParent = xDoc.SelectSingleNode("ERRMSG")
             ' The root must be ERRMSG, or xParent is Nothing and this throws. Callers upper-case
-            ' both the XML and MsgType, so the match ignores case.
+            ' MsgType, as the message types are written.
             nXmlNodeCount = xParent.SelectNodes(MsgType).Count
             If nXmlNodeCount > 0 Then
                 FnIsMsgTypeExist = True
@@ -283,7 +283,7 @@ Partial Class UL_INS_CommsnDetls_Add
                         ' On add, edit or C, business-rule exceptions get resource text P038
                         ' appended and become a yes/no prompt. With no such exceptions the message
                         ' is a plain OK.
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
 
                             tstatus = "yesno"
@@ -320,7 +320,7 @@ Partial Class UL_INS_CommsnDetls_Add
             ' Process messages are checked first, so when both types are present the Validations
             ' branch never runs. ScrType from ViewState wins, otherwise Y or N depending on
             ' whether a child page exists.
-            If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+            If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                 Dim FnActn As String
                 If Not (Me.ViewState("ScrType") = Nothing) Then
                     FnActn = Me.ViewState("ScrType")
@@ -334,7 +334,7 @@ Partial Class UL_INS_CommsnDetls_Add
 
                 HdnScrType.Value = Trim(FnActn)
                 StrAlt = StrAlt & "FnAfterTBaction('" & Trim(FnActn) & "');"
-            ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+            ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                 ' After a validation failure the toolbar returns to the action that was active
                 ' before this one, and it is rebuilt for the screen type.
                 ToolTxt.Value = Me.ViewState("PreTBAction")

@@ -4,6 +4,8 @@ Imports WELNONOFRW.FRW.TTErrorHandler
 
 Partial Public Class UL_INS_CommsnDetls_Add
     Inherits System.Web.UI.Page
+    ' Set when the menu rights refuse this request, so that no event handler runs for it.
+    Private blnMnuRefused As Boolean
 
 #Region "Page events"
     Private Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
@@ -32,6 +34,7 @@ Partial Public Class UL_INS_CommsnDetls_Add
             Session("UNQID") = Session.SessionID
             Dim CrtStatus() As String = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
             If CrtStatus(0) <> "-1" Then
+                blnMnuRefused = True
                 If ViewState("IsFromPostBack") = "True" Then
                     ProcBtnUp()
                 Else
@@ -132,6 +135,10 @@ Partial Public Class UL_INS_CommsnDetls_Add
             Session("TTErrMsg") = TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
             Response.Redirect("/Includes/TTErrPage.aspx")
         End Try
+    End Sub
+
+    Protected Overrides Sub RaisePostBackEvent(ByVal sourceControl As IPostBackEventHandler, ByVal eventArgument As String)
+        If Not blnMnuRefused Then MyBase.RaisePostBackEvent(sourceControl, eventArgument)
     End Sub
 
     Private Sub Page_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreRender
@@ -246,7 +253,7 @@ Partial Public Class UL_INS_CommsnDetls_Add
         If strPrsKeyValues.Length > 3 Then TXTBrID.Text = strPrsKeyValues(3)
         If strPrsKeyValues.Length > 4 Then TXTPrdID.Text = strPrsKeyValues(4)
         If strPrsKeyValues.Length > 5 Then TXTAcctID.Text = strPrsKeyValues(5)
-        If strPrsKeyValues.Length > 1 Then
+        If strPrsKeyValues.Length > 2 Then
             Select Case strPrsKeyValues(2)
                 Case "C"
                     ToolTxt.Value = "C"

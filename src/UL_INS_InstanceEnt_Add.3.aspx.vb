@@ -27,6 +27,8 @@ Imports TTText
 Imports WELNONO.OM_INSUR
 Partial Public Class UL_INS_InstanceEnt_Add
     Inherits System.Web.UI.Page
+    ' Set when the menu rights refuse this request, so that no event handler runs for it.
+    Private blnMnuRefused As Boolean
 
     Private Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
         Try
@@ -71,8 +73,10 @@ Partial Public Class UL_INS_InstanceEnt_Add
             arrRoles = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat) & "  " & (System.DateTime.Now.TimeOfDay.ToString), Session("evBrId"), Session("evJobRole"), StrErrMsg)
             ' Any first element other than "-1" means the rights check did not pass, and the
             ' second element holds the message. The first such request shows the message page and
-            ' sets the flag; a later request with the flag set goes up a page instead.
+            ' sets the flag; a later request with the flag set goes up a page instead. No event
+            ' handler runs for a refused request.
             If Not arrRoles(0) = "-1" Then
+                blnMnuRefused = True
                 If (Me.ViewState("IsFromPostBack") = "True") Then
                     ProcBtnUp()
                     Exit Sub
@@ -230,6 +234,10 @@ Partial Public Class UL_INS_InstanceEnt_Add
             Session("TTErrMsg") = WELNONOFRW.FRW.TTErrorHandler.TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
             Response.Redirect("/Includes/TTErrPage.aspx")
         End Try
+    End Sub
+
+    Protected Overrides Sub RaisePostBackEvent(ByVal sourceControl As IPostBackEventHandler, ByVal eventArgument As String)
+        If Not blnMnuRefused Then MyBase.RaisePostBackEvent(sourceControl, eventArgument)
     End Sub
 
     Private Sub Page_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.PreRender

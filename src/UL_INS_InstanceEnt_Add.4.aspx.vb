@@ -24,7 +24,7 @@ Partial Public Class UL_INS_InstanceEnt_Add
             Dim values() As String
             Dim blnAllowErrOverride As Boolean
             pb4str = HdnErrMsgvalue.Value
-            blnAllowErrOverride = pb4str = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions"))
+            blnAllowErrOverride = pb4str = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions"))
             If blnAllowErrOverride = True Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
@@ -64,7 +64,7 @@ Partial Public Class UL_INS_InstanceEnt_Add
 
                     If ToolTxt.Value = "C" Then
 
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             If pb4str = "N" Then
                                 blnExpErrRes = True
                             ElseIf blnHasChildPage = True Then
@@ -177,6 +177,7 @@ Partial Public Class UL_INS_InstanceEnt_Add
     End Sub
 
     Private Sub TXTCusID_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTCusID.TextChanged
+        If blnMnuRefused Then Exit Sub
         Try
             Me.TXTCusID.Attributes.Add("OnTextChanged", "fnOnProcessStart();")
             Dim TXTCusIDRes As Object
@@ -203,6 +204,7 @@ Partial Public Class UL_INS_InstanceEnt_Add
         End Try
     End Sub
     Private Sub TXTNominID_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TXTNominID.TextChanged
+        If blnMnuRefused Then Exit Sub
         Try
             Me.TXTNominID.Attributes.Add("OnTextChanged", "fnOnProcessStart();")
             Dim TXTNominIDRes As Object
@@ -327,20 +329,20 @@ Partial Public Class UL_INS_InstanceEnt_Add
             dsMenu = ObjOmMgr.FnGetUpMenuDetl((FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
 
 
-            If dsMenu.Tables.Count > 0 Then
+            If dsMenu.Tables.Count > 0 AndAlso dsMenu.Tables(0).Rows.Count > 0 Then
                 Dim drow As DataRow
                 drow = dsMenu.Tables(0).Rows(0)
                 Dim strTmpPg, link As String
                 Dim MnuType As String
 
                 strTmpPg = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drow("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drow("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drow("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drow("AccessRights").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drow("MId"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drow("ScrId"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drow("MenuPath"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drow("AccessRights"), "String")
 
-                link = FnChkDBNull(drow("link").Trim(), "String")
-                MnuType = FnChkDBNull(drow("MnuType").Trim(), "String")
+                link = FnChkDBNull(drow("link"), "String")
+                MnuType = FnChkDBNull(drow("MnuType"), "String")
                 Dim strRes As String
                 If MnuType = "M" Then ' For Menu
                     strRes = link

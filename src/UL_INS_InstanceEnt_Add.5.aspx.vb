@@ -6,19 +6,19 @@ Partial Class UL_INS_InstanceEnt_Add
         Try
             Dim dsMenuChk As DataSet = New DataSet
             dsMenuChk = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsMenuChk.Tables.Count > 0 Then
+            If dsMenuChk.Tables.Count > 0 AndAlso dsMenuChk.Tables(0).Rows.Count > 0 Then
                 Dim drMenuChk As DataRow
                 drMenuChk = dsMenuChk.Tables(0).Rows(0)
                 Dim StrOld As String
 
                 StrOld = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMenuChk.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenuChk.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenuChk.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMenuChk.Item("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drMenuChk.Item("MId"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenuChk.Item("ScrId"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenuChk.Item("MenuPath"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drMenuChk.Item("AccessRights"), "String")
 
-                Dim strurl As String = FnChkDBNull(drMenuChk.Item("link").Trim, "String")
-                Dim strMnuType As String = FnChkDBNull(drMenuChk.Item("MnuType").Trim, "String")
+                Dim strurl As String = FnChkDBNull(drMenuChk.Item("link"), "String")
+                Dim strMnuType As String = FnChkDBNull(drMenuChk.Item("MnuType"), "String")
 
                 If strMnuType = "M" Then
                     strurl = strurl
@@ -537,7 +537,7 @@ Partial Class UL_INS_InstanceEnt_Add
         End Try
     End Sub
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As System.Xml.XmlDocument, ByVal DView As DataView)
-        Dim strCtlPrefix As String
+        Dim strCtlPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
         Try
             Dim rowcount As Integer = DView.Count - 1
             Dim intRowCount As Integer

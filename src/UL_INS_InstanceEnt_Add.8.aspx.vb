@@ -254,7 +254,7 @@ Partial Class UL_INS_InstanceEnt_Add
                         StrDefFocus = "ok"
                         StrDefEvent = "ok"
                     Case "C", "A"
-                        If FnIsMsgTypeExist(UCase(Me.StrRtnErrMsg), UCase("BRExceptions")) = True Then
+                        If FnIsMsgTypeExist(Me.StrRtnErrMsg, UCase("BRExceptions")) = True Then
                             Me.StrRtnErrMsg = FnSetTagValue(Me.StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", Me.strlang, "MSG"))
                             StrBtnType = "yesno"
                             StrDefFocus = "yes"
@@ -265,7 +265,7 @@ Partial Class UL_INS_InstanceEnt_Add
                             StrDefEvent = "ok"
                         End If
                     Case "E"
-                        If FnIsMsgTypeExist(UCase(Me.StrRtnErrMsg), UCase("BRExceptions")) = True Then
+                        If FnIsMsgTypeExist(Me.StrRtnErrMsg, UCase("BRExceptions")) = True Then
                             Me.StrRtnErrMsg = FnSetTagValue(Me.StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", Me.strlang, "MSG"))
                             StrBtnType = "yesno"
                             StrDefFocus = "yes"
@@ -295,7 +295,7 @@ Partial Class UL_INS_InstanceEnt_Add
             End If
             StrMsgFunction = "<SCRIPT language='javascript'>FnDispMsg('" & System.Web.HttpUtility.JavaScriptStringEncode(Me.StrRtnErrMsg) & "','','','" & System.Web.HttpUtility.JavaScriptStringEncode(StrBtnType) & "', 'Alert',true,'" & System.Web.HttpUtility.JavaScriptStringEncode(StrDefFocus) & "','" & System.Web.HttpUtility.JavaScriptStringEncode(StrDefEvent) & "','" & System.Web.HttpUtility.JavaScriptStringEncode(ExpMsg) & "');"
 
-            If AfterTbAction = True And FnIsMsgTypeExist(UCase(Me.StrRtnErrMsg), UCase("Process")) = True Then
+            If AfterTbAction = True And FnIsMsgTypeExist(Me.StrRtnErrMsg, UCase("Process")) = True Then
                 If Not Me.ViewState("ScrType") = Nothing Then
                     StrScrType = Me.ViewState("ScrType")
                 Else
@@ -308,7 +308,7 @@ Partial Class UL_INS_InstanceEnt_Add
                 Me.HdnScrType.Value = Trim(StrScrType)
 
                 StrMsgFunction = StrMsgFunction & "FnAfterTBaction('" & Trim(StrScrType) & "');"
-            ElseIf FnIsMsgTypeExist(UCase(Me.StrRtnErrMsg), UCase("Validations")) = True Then
+            ElseIf FnIsMsgTypeExist(Me.StrRtnErrMsg, UCase("Validations")) = True Then
                 Me.ToolTxt.Value = Me.ViewState("PreTBAction")
                 If Not Me.ViewState("ScrType") = Nothing Then
                     StrScrType = Me.ViewState("ScrType")

@@ -358,9 +358,9 @@ Partial Public Class UL_INS_InstanceEnt_Add
                dt = Nothing
            End If
 
-           ' The earlier value must still be in the reloaded list. FindByValue returns Nothing
-           ' otherwise, and setting Selected then throws.
-           ctrlName.Items.FindByValue(FnChkDBNull(strValSelected, "String")).Selected = True
+           ' The earlier value is selected again if it is still in the reloaded list; otherwise
+           ' the list shows its first item.
+           If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strValSelected, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strValSelected, "String")).Selected = True
        Catch
            Throw
        End Try
@@ -410,7 +410,7 @@ Partial Public Class UL_INS_InstanceEnt_Add
                End Select
            Next
 
-           If strPrsKeyValues.Length > 1 Then
+           If strPrsKeyValues.Length > 2 Then
                Select Case strPrsKeyValues(2)
                    ' "C" is shown as C but the toolbar runs as "M". An empty action becomes "Z".
                    Case "C"
@@ -424,7 +424,7 @@ Partial Public Class UL_INS_InstanceEnt_Add
                        FnToolbarActions(ToolTxt.Value, True)
                End Select
            Else
-               ' With no separator in KeyWords, the action falls back to Z without running
+               ' With no action part in KeyWords, the action falls back to Z without running
                ' toolbar actions.
                ToolTxt.Value = "Z"
            End If

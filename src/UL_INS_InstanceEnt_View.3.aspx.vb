@@ -5,6 +5,8 @@ Imports System.Xml
 
 Partial Public Class UL_INS_InstanceEnt_View
     Inherits System.Web.UI.Page
+    ' Set when the menu rights refuse this request, so that no event handler runs for it.
+    Private blnMnuRefused As Boolean
 #Region "Procedure : Page_Load"
     'Function/Procedure : Page_Load
     'Input Params       : sender as object, e AS System.EventArgs
@@ -49,11 +51,12 @@ Partial Public Class UL_INS_InstanceEnt_View
             ' The first part of the hidden query string value identifies the menu. The
             ' timestamp is the formatted date, two spaces, then the time of day.
             CrtStatus = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
-            ' Any status other than "-1" stops the page. The first refusal shows CrtStatus(1)
-            ' and marks IsFromPostBack. The next refused request, or acknowledging the message
-            ' in btnHdnErrMsg_ServerClick, then navigates up instead of showing the message
-            ' again.
+            ' Any status other than "-1" stops the page, and no event handler runs for the
+            ' request. The first refusal shows CrtStatus(1) and marks IsFromPostBack. The next
+            ' refused request, such as the one acknowledging the message, then navigates up
+            ' instead of showing the message again.
             If CrtStatus(0) <> "-1" Then
+                blnMnuRefused = True
                 If ViewState("IsFromPostBack") = "True" Then
                     ProcBtnUp()
                 Else
@@ -187,6 +190,10 @@ Partial Public Class UL_INS_InstanceEnt_View
         End Try
     End Sub
 #End Region
+
+    Protected Overrides Sub RaisePostBackEvent(ByVal sourceControl As IPostBackEventHandler, ByVal eventArgument As String)
+        If Not blnMnuRefused Then MyBase.RaisePostBackEvent(sourceControl, eventArgument)
+    End Sub
 
 #Region "Procedure : Page_PreRender"
     'Function/Procedure : Page_PreRender
@@ -388,7 +395,7 @@ Partial Public Class UL_INS_InstanceEnt_View
             ' A "Y" reply to a message containing BRExceptions allows the override and replays
             ' the earlier action. The value is then cleared so the override is not applied
             ' again.
-            If strMsgType = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If strMsgType = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -430,7 +437,7 @@ Partial Public Class UL_INS_InstanceEnt_View
                     ' Otherwise, with a child page, the tag is kept in OprtnTagTemp and the
                     ' previous action becomes "M".
                     If ToolTxt.Value = "C" Then
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             If strMsgType = "N" Then
                                 blnShowPopUp = True
                             ElseIf blnHasChildPage Then

@@ -134,15 +134,15 @@ Partial Public Class UL_INS_InstanceEnt_View
         Try
             dsTmp = New DataSet
             dsTmp = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value(), 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value(), 1), Session("evUsrId"), Session("evJobRole"))
-            If dsTmp.Tables.Count > 0 Then
+            If dsTmp.Tables.Count > 0 AndAlso dsTmp.Tables(0).Rows.Count > 0 Then
                 Dim dtrMenuPageInfo As DataRow = dsTmp.Tables(0).Rows(0)
                 Dim PageQryStr As String = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dtrMenuPageInfo("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtrMenuPageInfo("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtrMenuPageInfo("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtrMenuPageInfo("AccessRights").Trim(), "String")
-                strLnk = FnChkDBNull(dtrMenuPageInfo("link").Trim(), "String")
-                strMnuType = FnChkDBNull(dtrMenuPageInfo("MnuType").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dtrMenuPageInfo("MId"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtrMenuPageInfo("ScrId"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtrMenuPageInfo("MenuPath"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtrMenuPageInfo("AccessRights"), "String")
+                strLnk = FnChkDBNull(dtrMenuPageInfo("link"), "String")
+                strMnuType = FnChkDBNull(dtrMenuPageInfo("MnuType"), "String")
                 If strMnuType = "M" Then
                     strNxtLnk = strLnk
                 Else
@@ -166,15 +166,15 @@ Partial Public Class UL_INS_InstanceEnt_View
         Try
             dsTmp = New DataSet
             dsTmp = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value(), 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value(), 1), Session("evUsrId"), Session("evJobRole"))
-            If dsTmp.Tables.Count > 0 Then
+            If dsTmp.Tables.Count > 0 AndAlso dsTmp.Tables(0).Rows.Count > 0 Then
                 Dim dtrMenuPageInfo As DataRow = dsTmp.Tables(0).Rows(0)
                 Dim PageQryStr As String = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dtrMenuPageInfo("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtrMenuPageInfo("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtrMenuPageInfo("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtrMenuPageInfo("AccessRights").Trim(), "String")
-                strLnk = FnChkDBNull(dtrMenuPageInfo("link").Trim(), "String")
-                strMnuType = FnChkDBNull(dtrMenuPageInfo("MnuType").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dtrMenuPageInfo("MId"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtrMenuPageInfo("ScrId"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtrMenuPageInfo("MenuPath"), "String") + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtrMenuPageInfo("AccessRights"), "String")
+                strLnk = FnChkDBNull(dtrMenuPageInfo("link"), "String")
+                strMnuType = FnChkDBNull(dtrMenuPageInfo("MnuType"), "String")
                 If strMnuType = "M" Then
                     strNxtLnk = strLnk
                 Else

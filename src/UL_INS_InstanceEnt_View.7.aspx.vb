@@ -254,7 +254,7 @@ Partial Public Class UL_INS_InstanceEnt_View
                         StrBtnCancelAction = "ok"
                         StrBtnNoAction = "ok"
                     Case "C", "A", "E"
-                        If FnIsMsgTypeExist(UCase(Me.StrRtnErrMsg), UCase("BRExceptions")) Then
+                        If FnIsMsgTypeExist(Me.StrRtnErrMsg, UCase("BRExceptions")) Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrBtnTypeAction = "yesno"
                             StrBtnCancelAction = "yes"
@@ -283,7 +283,7 @@ Partial Public Class UL_INS_InstanceEnt_View
             Else
                 StrMsgDisp = "<SCRIPT language='javascript'>FnDispMsg('" + Me.StrRtnErrMsg + "','','','" + StrBtnTypeAction + "', 'Alert',true,'" + StrBtnCancelAction + "','" + StrBtnNoAction + "','" + StrChildText + "');"
 
-                If AfterTbAction = True And (FnIsMsgTypeExist(UCase(Me.StrRtnErrMsg), UCase("Process"))) Then
+                If AfterTbAction = True And (FnIsMsgTypeExist(Me.StrRtnErrMsg, UCase("Process"))) Then
                     'to assign the ScrType from ViewState
                     If ViewState("ScrType") <> Nothing Then
                         ScrType = CType(ViewState("ScrType"), String)
@@ -295,7 +295,7 @@ Partial Public Class UL_INS_InstanceEnt_View
                     Me.HdnScrType.Value = Trim(ScrType)
                     StrMsgDisp = StrMsgDisp & "FnAfterTBaction('" & Trim(ScrType) & "');"
 
-                ElseIf FnIsMsgTypeExist(UCase(Me.StrRtnErrMsg), UCase("Validations")) Then
+                ElseIf FnIsMsgTypeExist(Me.StrRtnErrMsg, UCase("Validations")) Then
                     ToolTxt.Value = ViewState("PreTBAction")
                     If ViewState("ScrType") <> Nothing Then
                         ScrType = CType(ViewState("ScrType"), String)

@@ -394,9 +394,9 @@ Partial Public Class UL_INS_InstanceEnt_View
                         TXTAcctID.Text = StrKeys(5).ToString()
                 End Select
             Next
-            If StrKeys.Length > 1 Then
+            If StrKeys.Length > 2 Then
                 ' Mode "C" is shown as "C" but runs the "M" toolbar actions. An empty mode becomes
-                ' "Z". A single-part key string sets "Z" without running toolbar actions.
+                ' "Z". A key string without a mode part sets "Z" without running toolbar actions.
                 Select Case StrKeys(2)
                     Case "C"
                         ToolTxt.Value = StrKeys(2)

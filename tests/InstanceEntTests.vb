@@ -149,18 +149,33 @@ Public Class InstanceEntTests
         Assert.Contains("Enter the branch, product and account.", objWeb.Message())
         Assert.Contains("<VALIDATIONS />", objWeb.Message())
         Assert.Equal("SB", objWeb.Value("TXTPrdID"))
+
+        ' A message whose text holds an ampersand shows as it is on a confirm.
+        objSite.FnExecute("UPDATE SAM_tResource SET ResValue = @p0 WHERE ResKey = 'INS019'", "The agent is not known: check its code & branch.")
+        objWeb.Toolbar("Z")
+        objWeb.Toolbar("N", FnKeys("1003"))
+        objWeb.Toolbar("C", "TXTPolicyID", "POL01", "TTNDurationYrs", "10", "CBOPremFreq", "Y", "TTNPremAmount", "100", "TXTAgentID", "AG99")
+        Assert.Contains("check its code &amp; branch.", objWeb.Message())
     End Sub
 
     <Fact>
     Public Sub MenuRightsCloseGetItAndTheErrorPage()
-        Dim objTeller As WebSession = FnOpen("TELLER1")
-        Assert.Contains("no rights", objTeller.Message())
-        objTeller.Post("btnHdnErrMsg")
-        Assert.Contains("FnLinkUp('/UI_login.aspx')", objTeller.Page)
+        ' The menu folders above the screens hold no screen id, as Close and the way up read them.
+        objSite.FnExecute("UPDATE SAM_tMnuMst SET ScrId = NULL WHERE MnuType = 'M'")
+        For Each StrScreen As String In {StrPage, "/UL_INS_InstanceEnt_View.aspx?ACR=NMDVZLFGCARUHP&MID=M102&SCR=INSINSTVIEW&MPT=Main",
+                                         "/UL_INS_CommsnDetls_Add.aspx?ACR=NMDVZLFGCARUHP&MID=M103&SCR=INSCOMMSN&MPT=Main"}
+            Dim objTeller As WebSession = WebSession.FnOpen(objSite.BaseUrl, "TELLER1", StrScreen)
+            Assert.Contains("no rights", objTeller.Message())
+            ' A refused user's post (an account typed, then a toolbar letter) runs no handler; the page goes up.
+            objTeller.Toolbar("N", FnKeys("1003"))
+            Assert.Equal("", objTeller.Message())
+            Assert.Contains("FnLinkUp('/UI_login.aspx')", objTeller.Page)
+            objTeller.Post("btnHdnErrMsg")
+            Assert.Contains("FnLinkUp('/UI_login.aspx')", objTeller.Page)
+            Assert.Contains("FnLinkUp('/UI_login.aspx')", WebSession.FnOpen(objSite.BaseUrl, "MAKER1", StrScreen).Post("BtnClose"))
+        Next
 
         Dim objWeb As WebSession = FnOpen("MAKER1")
-        objWeb.Post("BtnClose")
-        Assert.Contains("FnLinkUp('/UI_login.aspx')", objWeb.Page)
         objWeb.Post("btnGetIt", "txtGetIt", "insent/n/BR01/SB/1003")
         Assert.Equal("1003", objWeb.Value("TXTAcctID"))
         Assert.Equal("Sunil Fernando - Savings", objWeb.Value("LBLAcctLName"))

@@ -2,6 +2,7 @@ Imports System.Diagnostics
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets
+Imports WELNONO.DAL_WELNONO
 
 ''' <summary>
 ''' Starts the built site (start.sh, without its build) on a free loopback port with a database of
@@ -38,6 +39,13 @@ Public Class SiteFixture
                 Threading.Thread.Sleep(500)
             End Try
         Loop
+    End Sub
+
+    ''' <summary>Changes the site's data as its administrator would, with the values as parameters.</summary>
+    Public Sub FnExecute(ByVal StrSql As String, ByVal ParamArray ArrParams() As Object)
+        FnUseFreshDb()
+        clsWELNONO.DbPath = DbPath
+        Call New clsWELNONO().FnExecuteNonQuery(StrSql, ArrParams)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
