@@ -360,7 +360,8 @@ Partial Public Class UL_INS_InstanceEnt_Add
 
            ' The earlier value is selected again if it is still in the reloaded list; otherwise
            ' the list shows its first item.
-           If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strValSelected, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strValSelected, "String")).Selected = True
+           Dim objPrevItem As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(strValSelected, "String"))
+           If Not IsNothing(objPrevItem) Then objPrevItem.Selected = True
        Catch
            Throw
        End Try
