@@ -1,4 +1,0 @@
-Partial Public Class UL_INS_CommsnDetls_Add
-    Inherits System.Web.UI.Page
-
-End Class
