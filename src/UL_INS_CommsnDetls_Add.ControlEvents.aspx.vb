@@ -12,20 +12,9 @@ Imports System.Security.Cryptography
 Imports System.Web.Mail.SmtpMail
 
 Imports TTDateWeb
-Imports TTtext.TTTextBox
-Imports TTtext.TTAmountBox
-Imports TTtext.TTCalendar
-Imports TTtext.TTDropDown
-Imports TTtext.TTListBox
-Imports TTtext.TTButton
-Imports TTtext.TTHyperLink
-Imports TTtext.TTCheckBox
-Imports TTtext.TTRadioButton
-Imports TTtext.TTLable
 
 Imports WELNONOFRW.FRW
 Imports WELNONOFRW.FRW.TTErrorHandler
-Imports OM_INSUR
 
 Partial Public Class UL_INS_CommsnDetls_Add
     Inherits System.Web.UI.Page

@@ -1,6 +1,5 @@
 #Region "Namespace"
 Imports WELNONOFRW.FRW
-Imports OM_INSUR
 Imports System.Xml
 Imports System.Data.OleDb
 Imports System.Drawing

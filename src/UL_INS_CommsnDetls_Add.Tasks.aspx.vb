@@ -1,11 +1,5 @@
 Imports System
-Imports TTDateWeb.Format
-Imports TTDateWeb.FormatHelper
-Imports OM_INSUR
-Imports WELNONOFRW.FRW.TTMaster
 Imports WELNONOFRW.FRW.TTXMLMessage
-Imports WELNONO.OM_Banking.clsSMSManager
-Imports WELNONO.OM_Banking
 Imports System.Web.Configuration
 Imports System.Web.UI
 Partial Class UL_INS_CommsnDetls_Add

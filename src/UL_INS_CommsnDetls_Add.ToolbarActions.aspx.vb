@@ -3,8 +3,6 @@ Imports System
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 
-Imports OM_INSUR
-
 Imports System.Web
 Imports System.Web.HttpContext
 #End Region

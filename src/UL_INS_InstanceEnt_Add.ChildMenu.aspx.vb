@@ -1,6 +1,3 @@
-Imports TTClsBaseFunc.TTClsBaseFunc
-Imports TTClsProcCntrlLib.TTClsProcOperations
-Imports OM_INSUR.TTClsOrgEntRlDisplay
 Imports System.Web.UI.HtmlControls
 Imports System.Xml
 Imports System.Data

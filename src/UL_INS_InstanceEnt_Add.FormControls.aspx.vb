@@ -5,13 +5,8 @@ Imports System.Web.UI
 Imports System.Web.UI.Page
 Imports System.Web.UI.WebControls
 Imports System.Web.UI.HtmlControls
-Imports TTClassLibrary
 Imports System.Web.Configuration
-Imports TTACLWeb
 Imports Microsoft.VisualBasic
-Imports CustomClassLib
-Imports TTMLConvWeb
-Imports OM_INSUR
 
 Partial Public Class UL_INS_InstanceEnt_Add
     Inherits System.Web.UI.Page

@@ -10,13 +10,10 @@ Imports System.Double
 Imports System.DateTime
 Imports System.Web.HttpContext
 Imports System.Web.HttpServerUtility
-Imports TTDateWeb.DateFun
 Imports System.Web.HttpUtility
 Imports System.Xml.Serialization
 
-Imports OM_INSUR
 Imports TTtext
-
 
 Partial Public Class UL_INS_InstanceEnt_Add
     Inherits System.Web.UI.Page

@@ -6,11 +6,6 @@ Imports System.Xml
 Imports System.Web.UI.WebControls
 Imports System.Web.UI.HtmlControls
 Imports System.Collections.Generic
-Imports WELNONOFRW.FRW.CustomValidations
-Imports WELNONOFRW.FRW.TTCustomAttributes.TTModel
-Imports WELNONOFRW.FRW.TTProcess
-Imports WELNONOFRW.FRW.TTDEBUG
-Imports THEMES.THEMEFRW
 Imports System.Web.Configuration
 Imports System.Runtime.CompilerServices
 Partial Class UL_INS_InstanceEnt_Add

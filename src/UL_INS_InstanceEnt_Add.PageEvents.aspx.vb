@@ -24,7 +24,6 @@ Imports System.Web.HttpResponse
 Imports System.Web.UI.WebControls.WebControl
 Imports System.Web.UI.Page
 Imports TTText
-Imports WELNONO.OM_INSUR
 Partial Public Class UL_INS_InstanceEnt_Add
     Inherits System.Web.UI.Page
     ' Set when the menu rights refuse this request, so that no event handler runs for it.

@@ -7,7 +7,6 @@ Imports System.Web.UI.WebControls
 Imports System.Web.UI.Page
 Imports System.Web.UI.HtmlControls
 Imports WELNONOFRW
-Imports OM_INSUR
 Imports Microsoft.VisualBasic
 
 Partial Public Class UL_INS_InstanceEnt_Add

@@ -1,14 +1,8 @@
-Imports WELNONO.FRW.BL
-Imports WELNONO.FRW.MetaData
-Imports WELNONO.FRW.Utils
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.Web.HttpServerUtility
 Imports System.Web.HttpContext
 Imports System.Web.HttpUtility
-Imports TTUtils
-
-Imports System.Web.Services
 
 Partial Public Class UL_INS_InstanceEnt_Add
     Inherits System.Web.UI.Page

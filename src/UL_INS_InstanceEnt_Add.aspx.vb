@@ -1,6 +1,5 @@
 Imports WELNONO.DAL_WELNONO
 Imports WELNONOFRW
-Imports WELNONOFRW.DOMXMLManip
 Imports System.Xml
 Imports System.Web
 Imports WELNONOFRW.FRW

@@ -6,11 +6,7 @@ Imports System.Web.UI.WebControls
 Imports System.Web.UI
 Imports System.Web.UI.Page
 Imports System.Web.UI.HtmlControls
-Imports TTUtils.CV
-Imports TTUtils
-Imports TTtext.Text
 Imports System.Web
-Imports OM
 
 Partial Public Class UL_INS_InstanceEnt_View
     Inherits System.Web.UI.Page

@@ -1,9 +1,6 @@
 Imports System.Web.UI
-Imports ALRIZA.Common
 Imports System.Data
 Imports System.Web.UI.WebControls
-Imports ALRIZA.Utilities
-Imports ALRIZA.Navigation.BLL
 
 Partial Public Class UL_INS_InstanceEnt_View
     Inherits System.Web.UI.Page

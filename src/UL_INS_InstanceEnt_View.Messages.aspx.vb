@@ -1,7 +1,6 @@
 Imports System.Web.UI.WebControls
 Imports System.Xml
 Imports Microsoft.VisualBasic
-Imports TTDateWeb.DateTimeUtility
 Imports System.Math
 Imports System.Web
 Imports System.web.UI

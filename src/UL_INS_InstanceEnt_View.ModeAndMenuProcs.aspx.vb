@@ -5,7 +5,6 @@ Imports System.Web.UI.Page
 Imports System.Web.UI.HtmlControls
 Imports System.Web.UI.WebControls
 Imports System.Xml
-Imports TTFramework
 Imports WELNONOFRW.FRW
 
 Partial Public Class UL_INS_InstanceEnt_View

@@ -5,14 +5,8 @@ Imports System.Web.UI.WebControls
 Imports System.Web.UI
 Imports System.Web
 
-Imports TTUtils.CV
 Imports TTDateWeb
-Imports OM_INSUR.OMLIB
 Imports System.Data.SqlClient
-
-Imports TTUtils
-Imports TTUtils.CommFun
-
 
 Partial Public Class UL_INS_InstanceEnt_View
     Inherits System.Web.UI.Page

@@ -1,7 +1,5 @@
 Imports System.Collections
-Imports TTUserWeb
 Imports TTDateWeb
-Imports TTDocCtrl
 Partial Public Class UL_INS_InstanceEnt_View
     Inherits System.Web.UI.Page
 

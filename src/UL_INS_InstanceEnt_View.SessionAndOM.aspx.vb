@@ -1,6 +1,5 @@
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
-Imports TTDateWeb.CalendarControl
 
 Partial Public Class UL_INS_InstanceEnt_View
     Inherits System.Web.UI.Page

@@ -2,12 +2,10 @@
 
 Imports System
 Imports System.Web
-Imports System.Web.Services
 Imports System.Data.SqlClient
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports TTDateWeb
-Imports OM_INSUR
 Imports WELNONOFRW.FRW
 Imports System.Web.HttpServerUtility
 Imports System.Web.HttpContext

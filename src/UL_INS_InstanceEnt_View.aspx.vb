@@ -5,13 +5,11 @@ Imports System.Web.UI.WebControls
 Imports System.Web.UI.HtmlControls
 
 Imports TTtext.FRW
-Imports TTDateWeb.FRW.TTDateWeb
 Imports TTUIFunctions.FRW.clsUIFunctions
 Imports WELNONOFRW.FRW.TTErrorHandler
 Imports WELNONOFRW.FRW.TTDeveloper
 Imports WELNONOFRW.FRW.TTXMLMessage
 Imports WELNONO.DAL_WELNONO
-Imports OM_INSUR
 Imports System.Web.Script.Serialization
 Imports WELNONOFRW
 Imports System.Web
