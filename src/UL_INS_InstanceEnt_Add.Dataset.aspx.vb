@@ -211,46 +211,44 @@ Partial Public Class UL_INS_InstanceEnt_Add
                 dsFlds.Tables("INS_tInstEnt").Rows.Add(drowINS_tInstEnt)
             End If
             With dsFlds.Tables("INS_tInstEnt").Rows(0)
-                .Item("DBrID") = DTXTBrID.Text.ToString
-                ' The TTtext boxes are read through a cast to TextBox, which works only if
-                ' TTtext is a TextBox or converts to one; otherwise it throws
-                ' InvalidCastException. Each D-prefixed column is filled from the DTXT box,
-                ' and each plain column from the TXT box of the same name.
-                .Item("BrID") = CType(TXTBrID, System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("DPrdID") = DTXTPrdID.Text.ToString
-                .Item("PrdID") = CType(TXTPrdID, System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("DAcctID") = DTXTAcctID.Text.ToString
-                .Item("AcctID") = CType(TXTAcctID, System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("DCusBrID") = DTXTCusBrID.Text.ToString
-                .Item("CusBrID") = CType(TXTCusBrID, System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("DCusID") = DTXTCusID.Text.ToString
-                .Item("CusID") = CType(TXTCusID, System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("AcctLName") = LBLAcctLName.Text.ToString
-                .Item("DPolicyID") = DTXTPolicyID.Text.ToString
-                .Item("PolicyID") = CType(TXTPolicyID, System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("PolicyTypeID") = CType(TXTPolicyTypeID, System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("PolicyNo") = CType(TXTPolicyNo, System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("InsStDt") = TTDInsStDt.Text.ToString
+                .Item("DBrID") = DTXTBrID.Text
+                ' Each D-prefixed column is filled from the DTXT box, and each plain column
+                ' from the TXT box of the same name.
+                .Item("BrID") = TXTBrID.Text
+                .Item("DPrdID") = DTXTPrdID.Text
+                .Item("PrdID") = TXTPrdID.Text
+                .Item("DAcctID") = DTXTAcctID.Text
+                .Item("AcctID") = TXTAcctID.Text
+                .Item("DCusBrID") = DTXTCusBrID.Text
+                .Item("CusBrID") = TXTCusBrID.Text
+                .Item("DCusID") = DTXTCusID.Text
+                .Item("CusID") = TXTCusID.Text
+                .Item("AcctLName") = LBLAcctLName.Text
+                .Item("DPolicyID") = DTXTPolicyID.Text
+                .Item("PolicyID") = TXTPolicyID.Text
+                .Item("PolicyTypeID") = TXTPolicyTypeID.Text
+                .Item("PolicyNo") = TXTPolicyNo.Text
+                .Item("InsStDt") = TTDInsStDt.Text
                 .Item("DurationYrs") = TTNDurationYrs.NumericValue
-                .Item("InsExpDt") = LBLInsExpDt.Text.ToString
+                .Item("InsExpDt") = LBLInsExpDt.Text
                 ' SelectedItem is Nothing when the list has no items, so this drop-down must
                 ' be populated before this runs. The same rule applies to CBOTitle.
-                .Item("PremFreq") = CBOPremFreq.SelectedItem.Value.ToString
+                .Item("PremFreq") = CBOPremFreq.SelectedItem.Value
                 .Item("SumAssured") = TTNSumAssured.NumericValue
                 .Item("PremAmount") = TTNPremAmount.NumericValue
                 ' The checkbox state goes through FnRtnBlnValue because the column is typed
                 ' String. IfExist is handled the same way.
                 .Item("RepAgent") = FnRtnBlnValue(CHKRepAgent)
-                .Item("DAgentID") = DTXTAgentID.Text.ToString
-                .Item("AgentID") = CType(TXTAgentID, System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("DDDCID") = DTXTDDCID.Text.ToString
-                .Item("DDCID") = CType(TXTDDCID, System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("AreaCd") = CType(TXTAreaCd, System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("Loantype") = CType(TXTLoantype, System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("LoanAcctNo") = CType(TXTLoanAcctNo, System.Web.UI.WebControls.TextBox).Text.ToString
+                .Item("DAgentID") = DTXTAgentID.Text
+                .Item("AgentID") = TXTAgentID.Text
+                .Item("DDDCID") = DTXTDDCID.Text
+                .Item("DDCID") = TXTDDCID.Text
+                .Item("AreaCd") = TXTAreaCd.Text
+                .Item("Loantype") = TXTLoantype.Text
+                .Item("LoanAcctNo") = TXTLoanAcctNo.Text
                 ' AccountDet is the only field passed through objEncoder, so this column holds
                 ' the encoded form, not the raw text.
-                .Item("AccountDet") = objEncoder.Encode(MULAccountDet.Text.ToString)
+                .Item("AccountDet") = objEncoder.Encode(MULAccountDet.Text)
             End With
 
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
@@ -262,11 +260,11 @@ Partial Public Class UL_INS_InstanceEnt_Add
                 ' HDNCusAdd and HDNNomAdd are each written twice, here and again into
                 ' SAM_tAddDetl. After this call both tables always carry the same address
                 ' values.
-                .Item("CusAdd") = HDNCusAdd.Value.ToString
-                .Item("HdnRead") = HDNHdnRead.Value.ToString
-                .Item("NomAdd") = HDNNomAdd.Value.ToString
-                .Item("NomRead") = HDNNomRead.Value.ToString
-                .Item("HdnBusnsDt") = HDNHdnBusnsDt.Value.ToString
+                .Item("CusAdd") = HDNCusAdd.Value
+                .Item("HdnRead") = HDNHdnRead.Value
+                .Item("NomAdd") = HDNNomAdd.Value
+                .Item("NomRead") = HDNNomRead.Value
+                .Item("HdnBusnsDt") = HDNHdnBusnsDt.Value
                 ' The nominee grid is carried as strings (its row XML, totals XML and
                 ' deleted-row list) plus the record count.
                 .Item("NomineeDetails_GrdXml") = GRDNomineeDetails.GetGridXml
@@ -282,8 +280,8 @@ Partial Public Class UL_INS_InstanceEnt_Add
                 dsFlds.Tables("SAM_tAddDetl").Rows.Add(drowSAM_tAddDetl)
             End If
             With dsFlds.Tables("SAM_tAddDetl").Rows(0)
-                .Item("ADDRESS") = HDNCusAdd.Value.ToString
-                .Item("NomineeAdd") = HDNNomAdd.Value.ToString
+                .Item("ADDRESS") = HDNCusAdd.Value
+                .Item("NomineeAdd") = HDNNomAdd.Value
             End With
 
             If dsFlds.Tables("SAM_tBrMst").Rows.Count <= 0 Then
@@ -292,8 +290,8 @@ Partial Public Class UL_INS_InstanceEnt_Add
                 dsFlds.Tables("SAM_tBrMst").Rows.Add(drowSAM_tBrMst)
             End If
             With dsFlds.Tables("SAM_tBrMst").Rows(0)
-                .Item("DBrId_SAM_tBrMst") = DTXTBrId_SAM_tBrMst.Text.ToString
-                .Item("BrId_SAM_tBrMst") = CType(TXTBrId_SAM_tBrMst, System.Web.UI.WebControls.TextBox).Text.ToString
+                .Item("DBrId_SAM_tBrMst") = DTXTBrId_SAM_tBrMst.Text
+                .Item("BrId_SAM_tBrMst") = TXTBrId_SAM_tBrMst.Text
             End With
 
             If dsFlds.Tables("DEP_tAcctNominLnk").Rows.Count <= 0 Then
@@ -302,9 +300,9 @@ Partial Public Class UL_INS_InstanceEnt_Add
                 dsFlds.Tables("DEP_tAcctNominLnk").Rows.Add(drowDEP_tAcctNominLnk)
             End If
             With dsFlds.Tables("DEP_tAcctNominLnk").Rows(0)
-                .Item("DNominID") = DTXTNominID.Text.ToString
-                .Item("NominID") = CType(TXTNominID, System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("NominReln") = CType(TXTNominReln, System.Web.UI.WebControls.TextBox).Text.ToString
+                .Item("DNominID") = DTXTNominID.Text
+                .Item("NominID") = TXTNominID.Text
+                .Item("NominReln") = TXTNominReln.Text
             End With
 
             If dsFlds.Tables("DEP_tApplntNomneeDetl").Rows.Count <= 0 Then
@@ -313,9 +311,9 @@ Partial Public Class UL_INS_InstanceEnt_Add
                 dsFlds.Tables("DEP_tApplntNomneeDetl").Rows.Add(drowDEP_tApplntNomneeDetl)
             End If
             With dsFlds.Tables("DEP_tApplntNomneeDetl").Rows(0)
-                .Item("Title") = CBOTitle.SelectedItem.Value.ToString
-                .Item("Initial") = CType(TXTInitial, System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("ApplnLName") = CType(TXTApplnLName, System.Web.UI.WebControls.TextBox).Text.ToString
+                .Item("Title") = CBOTitle.SelectedItem.Value
+                .Item("Initial") = TXTInitial.Text
+                .Item("ApplnLName") = TXTApplnLName.Text
             End With
 
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
@@ -324,10 +322,10 @@ Partial Public Class UL_INS_InstanceEnt_Add
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(drowTBLCONTROLDEF)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                .Item("URL") = HDN_URL.Value.ToString
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-                .Item("DisableAll") = HDNDisableAll.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                .Item("DisableAll") = HDNDisableAll.Value
             End With
 
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then

@@ -35,22 +35,22 @@ Partial Public Class UL_INS_InstanceEnt_Add
             drINS_tInstEnt = dsFlds.Tables("INS_tInstEnt").Rows(0)
 
             Me.DTXTBrID.Text = FnChkDBNull(drINS_tInstEnt("DBrID"), "String")
-            CType(Me.TXTBrID, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drINS_tInstEnt("BrID"), "String")
+            Me.TXTBrID.Text = FnChkDBNull(drINS_tInstEnt("BrID"), "String")
             Me.DTXTPrdID.Text = FnChkDBNull(drINS_tInstEnt("DPrdID"), "String")
-            CType(Me.TXTPrdID, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drINS_tInstEnt("PrdID"), "String")
+            Me.TXTPrdID.Text = FnChkDBNull(drINS_tInstEnt("PrdID"), "String")
             Me.DTXTAcctID.Text = FnChkDBNull(drINS_tInstEnt("DAcctID"), "String")
-            CType(Me.TXTAcctID, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drINS_tInstEnt("AcctID"), "String")
+            Me.TXTAcctID.Text = FnChkDBNull(drINS_tInstEnt("AcctID"), "String")
             Me.DTXTCusBrID.Text = FnChkDBNull(drINS_tInstEnt("DCusBrID"), "String")
-            CType(Me.TXTCusBrID, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drINS_tInstEnt("CusBrID"), "String")
+            Me.TXTCusBrID.Text = FnChkDBNull(drINS_tInstEnt("CusBrID"), "String")
             Me.DTXTCusID.Text = FnChkDBNull(drINS_tInstEnt("DCusID"), "String")
-            CType(Me.TXTCusID, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drINS_tInstEnt("CusID"), "String")
+            Me.TXTCusID.Text = FnChkDBNull(drINS_tInstEnt("CusID"), "String")
             Me.LBLAcctLName.Text = FnChkDBNull(drINS_tInstEnt("AcctLName"), "String")
             Me.DTXTPolicyID.Text = FnChkDBNull(drINS_tInstEnt("DPolicyID"), "String")
-            CType(Me.TXTPolicyID, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drINS_tInstEnt("PolicyID"), "String")
-            CType(Me.TXTPolicyTypeID, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drINS_tInstEnt("PolicyTypeID"), "String")
-            CType(Me.TXTPolicyNo, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drINS_tInstEnt("PolicyNo"), "String")
+            Me.TXTPolicyID.Text = FnChkDBNull(drINS_tInstEnt("PolicyID"), "String")
+            Me.TXTPolicyTypeID.Text = FnChkDBNull(drINS_tInstEnt("PolicyTypeID"), "String")
+            Me.TXTPolicyNo.Text = FnChkDBNull(drINS_tInstEnt("PolicyNo"), "String")
             Me.TTDInsStDt.Text = FnChkDBNull(drINS_tInstEnt("InsStDt"), "String")
-            CType(Me.TTNDurationYrs, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drINS_tInstEnt("DurationYrs"), "Double")
+            Me.TTNDurationYrs.Text = FnChkDBNull(drINS_tInstEnt("DurationYrs"), "Double")
             Me.LBLInsExpDt.Text = FnChkDBNull(drINS_tInstEnt("InsExpDt"), "String")
             Me.CBOPremFreq.ClearSelection()
             ' The stored frequency must equal the value of one item in CBOPremFreq, because
@@ -58,16 +58,16 @@ Partial Public Class UL_INS_InstanceEnt_Add
             ' ClearSelection runs first so the earlier choice does not stay selected beside the
             ' new one.
             Me.CBOPremFreq.Items.FindByValue(FnChkDBNull(drINS_tInstEnt("PremFreq"), "String")).Selected = True
-            CType(Me.TTNSumAssured, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drINS_tInstEnt("SumAssured"), "Double")
-            CType(Me.TTNPremAmount, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drINS_tInstEnt("PremAmount"), "Double")
+            Me.TTNSumAssured.Text = FnChkDBNull(drINS_tInstEnt("SumAssured"), "Double")
+            Me.TTNPremAmount.Text = FnChkDBNull(drINS_tInstEnt("PremAmount"), "Double")
             FnSetBlnValue(Me.CHKRepAgent, FnChkDBNull(drINS_tInstEnt("RepAgent"), "String"))
             Me.DTXTAgentID.Text = FnChkDBNull(drINS_tInstEnt("DAgentID"), "String")
-            CType(Me.TXTAgentID, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drINS_tInstEnt("AgentID"), "String")
+            Me.TXTAgentID.Text = FnChkDBNull(drINS_tInstEnt("AgentID"), "String")
             Me.DTXTDDCID.Text = FnChkDBNull(drINS_tInstEnt("DDDCID"), "String")
-            CType(Me.TXTDDCID, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drINS_tInstEnt("DDCID"), "String")
-            CType(Me.TXTAreaCd, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drINS_tInstEnt("AreaCd"), "String")
-            CType(Me.TXTLoantype, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drINS_tInstEnt("Loantype"), "String")
-            CType(Me.TXTLoanAcctNo, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drINS_tInstEnt("LoanAcctNo"), "String")
+            Me.TXTDDCID.Text = FnChkDBNull(drINS_tInstEnt("DDCID"), "String")
+            Me.TXTAreaCd.Text = FnChkDBNull(drINS_tInstEnt("AreaCd"), "String")
+            Me.TXTLoantype.Text = FnChkDBNull(drINS_tInstEnt("Loantype"), "String")
+            Me.TXTLoanAcctNo.Text = FnChkDBNull(drINS_tInstEnt("LoanAcctNo"), "String")
             ' The stored account details go through objEncoder.Decode before they are shown, so
             ' the column holds the encoded form, not the display text.
             Me.MULAccountDet.Text = objEncoder.Decode(FnChkDBNull(drINS_tInstEnt("AccountDet"), "String"))
@@ -114,7 +114,7 @@ Partial Public Class UL_INS_InstanceEnt_Add
             drSAM_tBrMst = dsFlds.Tables("SAM_tBrMst").Rows(0)
             ' The branch master fields are filled separately from the TXTBrID key field.
             Me.DTXTBrId_SAM_tBrMst.Text = FnChkDBNull(drSAM_tBrMst("DBrId_SAM_tBrMst"), "String")
-            CType(Me.TXTBrId_SAM_tBrMst, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drSAM_tBrMst("BrId_SAM_tBrMst"), "String")
+            Me.TXTBrId_SAM_tBrMst.Text = FnChkDBNull(drSAM_tBrMst("BrId_SAM_tBrMst"), "String")
             drSAM_tBrMst = Nothing
             If dsFlds.Tables("DEP_tAcctNominLnk").Rows.Count <= 0 Then
                 Dim drDEP_tAcctNominLnk As DataRow = dsFlds.Tables("DEP_tAcctNominLnk").NewRow
@@ -122,8 +122,8 @@ Partial Public Class UL_INS_InstanceEnt_Add
             End If
             Dim drAcctNominLnk As DataRow = dsFlds.Tables("DEP_tAcctNominLnk").Rows(0)
             Me.DTXTNominID.Text = FnChkDBNull(drAcctNominLnk("DNominID"), "String")
-            CType(Me.TXTNominID, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drAcctNominLnk("NominID"), "String")
-            CType(Me.TXTNominReln, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drAcctNominLnk("NominReln"), "String")
+            Me.TXTNominID.Text = FnChkDBNull(drAcctNominLnk("NominID"), "String")
+            Me.TXTNominReln.Text = FnChkDBNull(drAcctNominLnk("NominReln"), "String")
             drAcctNominLnk = Nothing
             If dsFlds.Tables("DEP_tApplntNomneeDetl").Rows.Count <= 0 Then
                 Dim drDEP_tApplntNomneeDetl As DataRow = dsFlds.Tables("DEP_tApplntNomneeDetl").NewRow
@@ -134,8 +134,8 @@ Partial Public Class UL_INS_InstanceEnt_Add
             ' The same rule applies as for CBOPremFreq: the stored title must match an item value
             ' of CBOTitle, and the old selection is cleared first.
             Me.CBOTitle.Items.FindByValue(FnChkDBNull(drApplntNomneeDetl("Title"), "String")).Selected = True
-            CType(Me.TXTInitial, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drApplntNomneeDetl("Initial"), "String")
-            CType(Me.TXTApplnLName, System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(drApplntNomneeDetl("ApplnLName"), "String")
+            Me.TXTInitial.Text = FnChkDBNull(drApplntNomneeDetl("Initial"), "String")
+            Me.TXTApplnLName.Text = FnChkDBNull(drApplntNomneeDetl("ApplnLName"), "String")
             drApplntNomneeDetl = Nothing
             'TCMPE;TBLCONTROLDEF
             Dim drTBLCONTROLDEF As DataRow
@@ -188,28 +188,28 @@ Partial Public Class UL_INS_InstanceEnt_Add
             Me.HDNNomRead.Value = ""
 
             Me.DTXTCusBrID.Text = ""
-            CType(Me.TXTCusBrID, System.Web.UI.WebControls.TextBox).Text = ""
+            Me.TXTCusBrID.Text = ""
             Me.DTXTCusID.Text = ""
-            CType(Me.TXTCusID, System.Web.UI.WebControls.TextBox).Text = ""
+            Me.TXTCusID.Text = ""
             Me.LBLAcctLName.Text = ""
             Me.DTXTPolicyID.Text = ""
-            CType(Me.TXTPolicyID, System.Web.UI.WebControls.TextBox).Text = ""
-            CType(Me.TXTPolicyTypeID, System.Web.UI.WebControls.TextBox).Text = ""
-            CType(Me.TXTPolicyNo, System.Web.UI.WebControls.TextBox).Text = ""
+            Me.TXTPolicyID.Text = ""
+            Me.TXTPolicyTypeID.Text = ""
+            Me.TXTPolicyNo.Text = ""
             Me.TTDInsStDt.Text = ""
-            CType(Me.TTNDurationYrs, System.Web.UI.WebControls.TextBox).Text = ""
+            Me.TTNDurationYrs.Text = ""
             Me.LBLInsExpDt.Text = ""
             Me.CBOPremFreq.ClearSelection()
-            CType(Me.TTNSumAssured, System.Web.UI.WebControls.TextBox).Text = ""
-            CType(Me.TTNPremAmount, System.Web.UI.WebControls.TextBox).Text = ""
+            Me.TTNSumAssured.Text = ""
+            Me.TTNPremAmount.Text = ""
             FnSetBlnValue(Me.CHKRepAgent, False)
             Me.DTXTAgentID.Text = ""
-            CType(Me.TXTAgentID, System.Web.UI.WebControls.TextBox).Text = ""
+            Me.TXTAgentID.Text = ""
             Me.DTXTDDCID.Text = ""
-            CType(Me.TXTDDCID, System.Web.UI.WebControls.TextBox).Text = ""
-            CType(Me.TXTAreaCd, System.Web.UI.WebControls.TextBox).Text = ""
-            CType(Me.TXTLoantype, System.Web.UI.WebControls.TextBox).Text = ""
-            CType(Me.TXTLoanAcctNo, System.Web.UI.WebControls.TextBox).Text = ""
+            Me.TXTDDCID.Text = ""
+            Me.TXTAreaCd.Text = ""
+            Me.TXTLoantype.Text = ""
+            Me.TXTLoanAcctNo.Text = ""
             ' Decode is called on an empty string here as well, so clearing goes through the same
             ' path as filling.
             Me.MULAccountDet.Text = objEncoder.Decode("")
@@ -217,15 +217,15 @@ Partial Public Class UL_INS_InstanceEnt_Add
             FnSetBlnValue(Me.CHKIfExist, False)
             '-------------SAM_tBrMst---------------
             Me.DTXTBrId_SAM_tBrMst.Text = ""
-            CType(Me.TXTBrId_SAM_tBrMst, System.Web.UI.WebControls.TextBox).Text = ""
+            Me.TXTBrId_SAM_tBrMst.Text = ""
             '-------------DEP_tAcctNominLnk---------------
             Me.DTXTNominID.Text = ""
-            CType(Me.TXTNominID, System.Web.UI.WebControls.TextBox).Text = ""
+            Me.TXTNominID.Text = ""
             '-------------DEP_tApplntNomneeDetl---------------
             Me.CBOTitle.ClearSelection()
-            CType(Me.TXTInitial, System.Web.UI.WebControls.TextBox).Text = ""
-            CType(Me.TXTApplnLName, System.Web.UI.WebControls.TextBox).Text = ""
-            CType(Me.TXTNominReln, System.Web.UI.WebControls.TextBox).Text = ""
+            Me.TXTInitial.Text = ""
+            Me.TXTApplnLName.Text = ""
+            Me.TXTNominReln.Text = ""
             '---------- TBLCONTROLDEF------------------
             Me.HDN_HDU_PK_ID.Value = ""
             Me.HDN_URL.Value = ""
@@ -247,7 +247,7 @@ Partial Public Class UL_INS_InstanceEnt_Add
         Try
             ' Only the account key is cleared; the branch and product keys keep their values.
             Me.DTXTAcctID.Text = ""
-            CType(Me.TXTAcctID, System.Web.UI.WebControls.TextBox).Text = ""
+            Me.TXTAcctID.Text = ""
         Catch
             Throw
         End Try
@@ -259,11 +259,11 @@ Partial Public Class UL_INS_InstanceEnt_Add
             ' Both branches do the same, so IsChildPage does not change the result. No focus is
             ' set while TXTCusBrID is disabled.
             If IsChildPage Then
-                If CType(Me.TXTCusBrID, System.Web.UI.WebControls.WebControl).Enabled Then
+                If Me.TXTCusBrID.Enabled Then
                     SetFocus("TXTCusBrID")
                 End If
             Else
-                If CType(Me.TXTCusBrID, System.Web.UI.WebControls.WebControl).Enabled Then
+                If Me.TXTCusBrID.Enabled Then
                     SetFocus("TXTCusBrID")
                 End If
             End If
@@ -285,30 +285,30 @@ Partial Public Class UL_INS_InstanceEnt_Add
             '---------- UL_INS_InstanceEnt_ADD.ascx ------------------
 
             'tcmp;table entity INS_tInstEnt
-            CType(Me.TXTCusBrID, System.Web.UI.WebControls.WebControl).Enabled = Enabled
+            Me.TXTCusBrID.Enabled = Enabled
             ' Only the non-key fields are switched here; TXTBrID, TXTPrdID and TXTAcctID follow
             ' FnEnableKeyCtls.
-            CType(Me.TXTCusID, System.Web.UI.WebControls.WebControl).Enabled = Enabled
+            Me.TXTCusID.Enabled = Enabled
             Me.LBLAcctLName.Enabled = Enabled
             ' ADDADDRESS is an HTML control, so it takes Disabled, the inverse of Enabled.
             ' FnEnableBtnCtls sets the same flag, so whichever of the two runs last decides its
             ' state.
             Me.ADDADDRESS.Disabled = Not Enabled
-            CType(Me.TXTPolicyID, System.Web.UI.WebControls.WebControl).Enabled = Enabled
-            CType(Me.TXTPolicyTypeID, System.Web.UI.WebControls.WebControl).Enabled = Enabled
-            CType(Me.TXTPolicyNo, System.Web.UI.WebControls.WebControl).Enabled = Enabled
+            Me.TXTPolicyID.Enabled = Enabled
+            Me.TXTPolicyTypeID.Enabled = Enabled
+            Me.TXTPolicyNo.Enabled = Enabled
             Me.TTDInsStDt.Enabled = Enabled
-            CType(Me.TTNDurationYrs, System.Web.UI.WebControls.WebControl).Enabled = Enabled
+            Me.TTNDurationYrs.Enabled = Enabled
             Me.LBLInsExpDt.Enabled = Enabled
             Me.CBOPremFreq.Enabled = Enabled
-            CType(Me.TTNSumAssured, System.Web.UI.WebControls.WebControl).Enabled = Enabled
-            CType(Me.TTNPremAmount, System.Web.UI.WebControls.WebControl).Enabled = Enabled
+            Me.TTNSumAssured.Enabled = Enabled
+            Me.TTNPremAmount.Enabled = Enabled
             Me.CHKRepAgent.Enabled = Enabled
-            CType(Me.TXTAgentID, System.Web.UI.WebControls.WebControl).Enabled = Enabled
-            CType(Me.TXTDDCID, System.Web.UI.WebControls.WebControl).Enabled = Enabled
-            CType(Me.TXTAreaCd, System.Web.UI.WebControls.WebControl).Enabled = Enabled
-            CType(Me.TXTLoantype, System.Web.UI.WebControls.WebControl).Enabled = Enabled
-            CType(Me.TXTLoanAcctNo, System.Web.UI.WebControls.WebControl).Enabled = Enabled
+            Me.TXTAgentID.Enabled = Enabled
+            Me.TXTDDCID.Enabled = Enabled
+            Me.TXTAreaCd.Enabled = Enabled
+            Me.TXTLoantype.Enabled = Enabled
+            Me.TXTLoanAcctNo.Enabled = Enabled
             Me.MULAccountDet.Enabled = Enabled
             Me.GRDNomineeDetails.Enabled = Enabled
             ' The add button is an HTML control and takes Disabled, the inverse of the grid's
@@ -316,14 +316,14 @@ Partial Public Class UL_INS_InstanceEnt_Add
             Me.btnAddToGRDNomineeDetails.Disabled = Not Enabled
             Me.CHKIfExist.Enabled = Enabled
             'TCMPE;SAM_tBrMst
-            CType(Me.TXTBrId_SAM_tBrMst, System.Web.UI.WebControls.WebControl).Enabled = Enabled
+            Me.TXTBrId_SAM_tBrMst.Enabled = Enabled
             'TCMPE;DEP_tAcctNominLnk
-            CType(Me.TXTNominID, System.Web.UI.WebControls.WebControl).Enabled = Enabled
+            Me.TXTNominID.Enabled = Enabled
             'TCMPE;DEP_tApplntNomneeDetl
             Me.CBOTitle.Enabled = Enabled
-            CType(Me.TXTInitial, System.Web.UI.WebControls.WebControl).Enabled = Enabled
-            CType(Me.TXTApplnLName, System.Web.UI.WebControls.WebControl).Enabled = Enabled
-            CType(Me.TXTNominReln, System.Web.UI.WebControls.WebControl).Enabled = Enabled
+            Me.TXTInitial.Enabled = Enabled
+            Me.TXTApplnLName.Enabled = Enabled
+            Me.TXTNominReln.Enabled = Enabled
             Me.ADDNomineeAdd.Disabled = Not Enabled
         Catch
             Throw
@@ -360,9 +360,9 @@ Partial Public Class UL_INS_InstanceEnt_Add
     Public Function FnEnableKeyCtls(ByVal Enabled As Boolean)
         Try
             'tcmpe;table entity INS_tInstEnt
-            CType(Me.TXTBrID, System.Web.UI.WebControls.WebControl).Enabled = Enabled
-            CType(Me.TXTPrdID, System.Web.UI.WebControls.WebControl).Enabled = Enabled
-            CType(Me.TXTAcctID, System.Web.UI.WebControls.WebControl).Enabled = Enabled
+            Me.TXTBrID.Enabled = Enabled
+            Me.TXTPrdID.Enabled = Enabled
+            Me.TXTAcctID.Enabled = Enabled
         Catch
             Throw
         End Try

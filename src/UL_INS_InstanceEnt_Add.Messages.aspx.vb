@@ -32,7 +32,7 @@ Partial Class UL_INS_InstanceEnt_Add
                                                      Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
-                    Session.Add(CStr(StrHdnPageQryStrScrNm & "CALLED"), "G")
+                    Session.Add(StrHdnPageQryStrScrNm & "CALLED", "G")
                     FnChangeColValues("evOprtnTag", "G")
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
@@ -57,7 +57,7 @@ Partial Class UL_INS_InstanceEnt_Add
                                                      Format(Now.Date, Global_asax.DateFormat), "History")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
-                    Session.Add(CStr(StrHdnPageQryStrScrNm & "CALLED"), "H")
+                    Session.Add(StrHdnPageQryStrScrNm & "CALLED", "H")
                     FnChangeColValues("evOprtnTag", "H")
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
@@ -82,7 +82,7 @@ Partial Class UL_INS_InstanceEnt_Add
                 End If
 
                 If FnRtnColValue("evOprtnTag") = "V" Then
-                    Session.Add(CStr(StrHdnPageQryStrScrNm & "CALLED"), "U")
+                    Session.Add(StrHdnPageQryStrScrNm & "CALLED", "U")
                     FnChangeColValues("evOprtnTag", "U")
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
@@ -165,7 +165,7 @@ Partial Class UL_INS_InstanceEnt_Add
                     If Append = True Then
                         Me.ColnEntVar(intLpCnt).Add(StrItemValue + ItemValue, "INNERTEXT")
                     Else
-                        Me.ColnEntVar(intLpCnt).Add(CStr(ItemValue), "INNERTEXT")
+                        Me.ColnEntVar(intLpCnt).Add(ItemValue, "INNERTEXT")
                     End If
                 End If
             Next

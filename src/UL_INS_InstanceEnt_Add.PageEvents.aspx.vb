@@ -138,8 +138,8 @@ Partial Public Class UL_INS_InstanceEnt_Add
                 FnFillcombo(CBOTitle, "Title")
                 ' These boxes post back as soon as they change, so customer and nominee lookups
                 ' run on the server.
-                CType(TXTCusID, TextBox).AutoPostBack = True
-                CType(TXTNominID, TextBox).AutoPostBack = True
+                TXTCusID.AutoPostBack = True
+                TXTNominID.AutoPostBack = True
                 If Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
                     ProcViewPgOpenAction()
                 End If

@@ -161,40 +161,40 @@ Partial Public Class UL_INS_InstanceEnt_View
                 drINSINS_tInstEnt = dsFlds.Tables("INS_tInstEnt").Rows(0)
             End If
             With drINSINS_tInstEnt
-                .Item("DBrID") = DTXTBrID.Text.ToString
-                .Item("BrID") = CType(TXTBrID, TextBox).Text.ToString
-                .Item("DPrdID") = DTXTPrdID.Text.ToString
-                .Item("PrdID") = CType(TXTPrdID, TextBox).Text.ToString
-                .Item("DAcctID") = DTXTAcctID.Text.ToString
-                .Item("AcctID") = CType(TXTAcctID, TextBox).Text.ToString
-                .Item("InsExpDt") = VLBInsExpDt.Text.ToString
-                .Item("DCusID") = DVLBCusID.Text.ToString
-                .Item("CusID") = VLBCusID.Text.ToString
-                .Item("AcctLName") = VLBAcctLName.Text.ToString
+                .Item("DBrID") = DTXTBrID.Text
+                .Item("BrID") = TXTBrID.Text
+                .Item("DPrdID") = DTXTPrdID.Text
+                .Item("PrdID") = TXTPrdID.Text
+                .Item("DAcctID") = DTXTAcctID.Text
+                .Item("AcctID") = TXTAcctID.Text
+                .Item("InsExpDt") = VLBInsExpDt.Text
+                .Item("DCusID") = DVLBCusID.Text
+                .Item("CusID") = VLBCusID.Text
+                .Item("AcctLName") = VLBAcctLName.Text
                 ' The check box is stored as a string through FnRtnBlnValue. It is read back
                 ' through FnSetBlnValue, so both helpers must agree on the stored form.
                 .Item("RepAgent") = FnRtnBlnValue(CHKRepAgent)
-                .Item("DPolicyID") = DVLBPolicyID.Text.ToString
-                .Item("PolicyID") = VLBPolicyID.Text.ToString
-                .Item("PolicyTypeID") = VLBPolicyTypeID.Text.ToString
-                .Item("PolicyNo") = VLBPolicyNo.Text.ToString
-                .Item("InsStDt") = VLBInsStDt.Text.ToString
-                .Item("DurationYrs") = VLBDurationYrs.Text.ToString
-                .Item("PremFreq") = VLBPremFreq.Text.ToString
-                .Item("SumAssured") = VLBSumAssured.Text.ToString
-                .Item("PremAmount") = VLBPremAmount.Text.ToString
-                .Item("DAgentID") = DVLBAgentID.Text.ToString
-                .Item("AgentID") = VLBAgentID.Text.ToString
-                .Item("DDDCID") = DVLBDDCID.Text.ToString
-                .Item("DDCID") = VLBDDCID.Text.ToString
-                .Item("AreaCd") = VLBAreaCd.Text.ToString
-                .Item("Loantype") = VLBLoantype.Text.ToString
-                .Item("LoanAcctNo") = VLBLoanAcctNo.Text.ToString
+                .Item("DPolicyID") = DVLBPolicyID.Text
+                .Item("PolicyID") = VLBPolicyID.Text
+                .Item("PolicyTypeID") = VLBPolicyTypeID.Text
+                .Item("PolicyNo") = VLBPolicyNo.Text
+                .Item("InsStDt") = VLBInsStDt.Text
+                .Item("DurationYrs") = VLBDurationYrs.Text
+                .Item("PremFreq") = VLBPremFreq.Text
+                .Item("SumAssured") = VLBSumAssured.Text
+                .Item("PremAmount") = VLBPremAmount.Text
+                .Item("DAgentID") = DVLBAgentID.Text
+                .Item("AgentID") = VLBAgentID.Text
+                .Item("DDDCID") = DVLBDDCID.Text
+                .Item("DDCID") = VLBDDCID.Text
+                .Item("AreaCd") = VLBAreaCd.Text
+                .Item("Loantype") = VLBLoantype.Text
+                .Item("LoanAcctNo") = VLBLoanAcctNo.Text
                 ' AccountDet is the only field passed through objEncoder before it is stored.
                 ' FnRetriveFromDs decodes it with the matching call, so the two calls must change
                 ' together. Otherwise the text box would show encoded text, or text encoded twice
                 ' on a later round trip.
-                .Item("AccountDet") = objEncoder.Encode(MULAccountDet.Text.ToString)
+                .Item("AccountDet") = objEncoder.Encode(MULAccountDet.Text)
             End With
 
             Dim drCONTROLTBLCONTROL As DataRow
@@ -205,11 +205,11 @@ Partial Public Class UL_INS_InstanceEnt_View
                 drCONTROLTBLCONTROL = dsFlds.Tables("TBLCONTROL").Rows(0)
             End If
             With drCONTROLTBLCONTROL
-                .Item("CusAdd") = HDNCusAdd.Value.ToString
-                .Item("HdnRead") = HDNHdnRead.Value.ToString
-                .Item("NomAdd") = HDNNomAdd.Value.ToString
-                .Item("NomRead") = HDNNomRead.Value.ToString
-                .Item("HdnBusnsDt") = HDNHdnBusnsDt.Value.ToString
+                .Item("CusAdd") = HDNCusAdd.Value
+                .Item("HdnRead") = HDNHdnRead.Value
+                .Item("NomAdd") = HDNNomAdd.Value
+                .Item("NomRead") = HDNNomRead.Value
+                .Item("HdnBusnsDt") = HDNHdnBusnsDt.Value
                 ' The nominee grid is carried as four separate values: grid XML, totals XML,
                 ' deleted rows and record count. All four must be saved and restored together for
                 ' the grid to come back in the same state.
@@ -232,8 +232,8 @@ Partial Public Class UL_INS_InstanceEnt_View
                 ' NomAdd, so both copies match after every assignment. Changing one of these
                 ' without the other lets the copies drift apart, and on the way back the ADDRESS
                 ' and NomineeAdd copies win.
-                .Item("ADDRESS") = HDNCusAdd.Value.ToString
-                .Item("NomineeAdd") = HDNNomAdd.Value.ToString
+                .Item("ADDRESS") = HDNCusAdd.Value
+                .Item("NomineeAdd") = HDNNomAdd.Value
             End With
 
             Dim drBrID_tCashTrans As DataRow
@@ -246,7 +246,7 @@ Partial Public Class UL_INS_InstanceEnt_View
             With drBrID_tCashTrans
                 ' This text box is separate from TXTBrID and fills SAM_tBrMst, not INS_tInstEnt,
                 ' despite the variable name.
-                .Item("BrId_SAM_tBrMst") = CType(TXTBrId_SAM_tBrMst, TextBox).Text.ToString
+                .Item("BrId_SAM_tBrMst") = TXTBrId_SAM_tBrMst.Text
             End With
 
             Dim drAcctNominLnk As DataRow
@@ -257,8 +257,8 @@ Partial Public Class UL_INS_InstanceEnt_View
                 drAcctNominLnk = dsFlds.Tables("DEP_tAcctNominLnk").Rows(0)
             End If
             With drAcctNominLnk
-                .Item("NominID") = CType(TXTNominID, TextBox).Text.ToString
-                .Item("NominReln") = CType(TXTNominReln, TextBox).Text.ToString
+                .Item("NominID") = TXTNominID.Text
+                .Item("NominReln") = TXTNominReln.Text
             End With
 
             Dim drNomneeDetl As DataRow
@@ -269,9 +269,9 @@ Partial Public Class UL_INS_InstanceEnt_View
                 drNomneeDetl = dsFlds.Tables("DEP_tApplntNomneeDetl").Rows(0)
             End If
             With drNomneeDetl
-                .Item("Title") = CType(TXTTitle, TextBox).Text.ToString
-                .Item("Initial") = CType(TXTInitial, TextBox).Text.ToString
-                .Item("ApplnLName") = CType(TXTApplnLName, TextBox).Text.ToString
+                .Item("Title") = TXTTitle.Text
+                .Item("Initial") = TXTInitial.Text
+                .Item("ApplnLName") = TXTApplnLName.Text
             End With
 
             Dim drCONTROLTBLCONTROLDEF As DataRow
@@ -282,10 +282,10 @@ Partial Public Class UL_INS_InstanceEnt_View
                 drCONTROLTBLCONTROLDEF = dsFlds.Tables("TBLCONTROLDEF").Rows(0)
             End If
             With drCONTROLTBLCONTROLDEF
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                .Item("URL") = HDN_URL.Value.ToString
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-                .Item("DisableAll") = HDNDisableAll.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                .Item("DisableAll") = HDNDisableAll.Value
             End With
 
             ' Unlike the other tables, only the existence of a row is ensured here. No reference
@@ -326,11 +326,11 @@ Partial Public Class UL_INS_InstanceEnt_View
                 ' Every value goes through FnChkDBNull because a freshly initialised row holds
                 ' DBNull in each column.
                 DTXTBrID.Text = FnChkDBNull(.Item("DBrID"), "String")
-                CType(TXTBrID, TextBox).Text = FnChkDBNull(.Item("BrID"), "String")
+                TXTBrID.Text = FnChkDBNull(.Item("BrID"), "String")
                 DTXTPrdID.Text = FnChkDBNull(.Item("DPrdID"), "String")
-                CType(TXTPrdID, TextBox).Text = FnChkDBNull(.Item("PrdID"), "String")
+                TXTPrdID.Text = FnChkDBNull(.Item("PrdID"), "String")
                 DTXTAcctID.Text = FnChkDBNull(.Item("DAcctID"), "String")
-                CType(TXTAcctID, TextBox).Text = FnChkDBNull(.Item("AcctID"), "String")
+                TXTAcctID.Text = FnChkDBNull(.Item("AcctID"), "String")
                 VLBInsExpDt.Text = FnChkDBNull(.Item("InsExpDt"), "String")
                 DVLBCusID.Text = FnChkDBNull(.Item("DCusID"), "String")
                 VLBCusID.Text = FnChkDBNull(.Item("CusID"), "String")
@@ -405,7 +405,7 @@ Partial Public Class UL_INS_InstanceEnt_View
                 drBrID_tCashTrans = dsFlds.Tables("SAM_tBrMst").Rows(0)
             End If
             With drBrID_tCashTrans
-                CType(TXTBrId_SAM_tBrMst, TextBox).Text = FnChkDBNull(.Item("BrId_SAM_tBrMst"), "String")
+                TXTBrId_SAM_tBrMst.Text = FnChkDBNull(.Item("BrId_SAM_tBrMst"), "String")
             End With
 
             Dim drAcctNominLnk As DataRow
@@ -416,8 +416,8 @@ Partial Public Class UL_INS_InstanceEnt_View
                 drAcctNominLnk = dsFlds.Tables("DEP_tAcctNominLnk").Rows(0)
             End If
             With drAcctNominLnk
-                CType(TXTNominID, TextBox).Text = FnChkDBNull(.Item("NominID"), "String")
-                CType(TXTNominReln, TextBox).Text = FnChkDBNull(.Item("NominReln"), "String")
+                TXTNominID.Text = FnChkDBNull(.Item("NominID"), "String")
+                TXTNominReln.Text = FnChkDBNull(.Item("NominReln"), "String")
             End With
 
             Dim drNomneeDetl As DataRow
@@ -428,9 +428,9 @@ Partial Public Class UL_INS_InstanceEnt_View
                 drNomneeDetl = dsFlds.Tables("DEP_tApplntNomneeDetl").Rows(0)
             End If
             With drNomneeDetl
-                CType(TXTTitle, TextBox).Text = FnChkDBNull(.Item("Title"), "String")
-                CType(TXTInitial, TextBox).Text = FnChkDBNull(.Item("Initial"), "String")
-                CType(TXTApplnLName, TextBox).Text = FnChkDBNull(.Item("ApplnLName"), "String")
+                TXTTitle.Text = FnChkDBNull(.Item("Title"), "String")
+                TXTInitial.Text = FnChkDBNull(.Item("Initial"), "String")
+                TXTApplnLName.Text = FnChkDBNull(.Item("ApplnLName"), "String")
             End With
 
             Dim drCONTROLTBLCONTROLDEF As DataRow
