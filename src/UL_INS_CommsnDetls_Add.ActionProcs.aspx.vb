@@ -479,7 +479,6 @@ Partial Public Class UL_INS_CommsnDetls_Add
         Dim vCStr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
         Try
             Dim NosOfRows, i As Integer
-            Dim vCPageCtlName As String
 
             Dim xmlSelectNode As XmlNode
             Dim vCXmlStr As String
@@ -507,7 +506,6 @@ Partial Public Class UL_INS_CommsnDetls_Add
         Try
             Dim dsmenubar As DataSet = New DataSet()
             Dim dr As DataRelation
-            Dim dc As DataColumn
             Dim i, tcount As Integer
             Dim StrMID, xmlString As String
             Dim resultDoc As XmlDocument = New XmlDocument()

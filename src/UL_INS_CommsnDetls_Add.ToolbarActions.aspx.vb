@@ -25,7 +25,6 @@ Partial Public Class UL_INS_CommsnDetls_Add
             Dim StrMainPgName As String
             Dim StrMPTPageName As String
             Dim StrAction As String
-            Dim dtAudit As DateTime
             If blnFrmShowMsg = False And Right(FnRtnColValue("evOprtnTag"), 1) = Action Then
             End If
             ' This is captured before any branch calls FnChangeColValues, so it holds the last

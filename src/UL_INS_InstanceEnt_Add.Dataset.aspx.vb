@@ -59,10 +59,8 @@ Partial Public Class UL_INS_InstanceEnt_Add
     ''' FnAssignToDataset sets a return value, so callers receive Nothing.
     ''' </summary>
     Function FnInitDataset()
-        Dim dtTbl As DataTable
         Dim drowTbl As DataRow
         Dim dColmn As DataColumnCollection
-        Dim typStr As Type
         Try
             dsFlds = New DataSet
             dsFlds.DataSetName = "DETAIL"

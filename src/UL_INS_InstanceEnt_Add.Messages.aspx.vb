@@ -229,14 +229,12 @@ Partial Class UL_INS_InstanceEnt_Add
             Dim StrDefFocus As String
             Dim StrDefEvent As String
             Dim StrBtnType As String
-            Dim StrMsg As String
             Dim XDoc As System.Xml.XmlDocument
             Dim RtnMsgs As XmlNode
             XDoc = New System.Xml.XmlDocument
             XDoc.XmlResolver = Nothing
             XDoc.LoadXml(Me.StrRtnErrMsg)
             RtnMsgs = XDoc.SelectSingleNode("ERRMSG")
-            Dim StrCntrlGrpNm As String
             Dim ExpMsg As String
             If RtnMsgs.SelectNodes("MSGBOXSET").Count > 0 Then
                 Call FnMsgBoxSettings(XDoc, StrBtnType, StrDefFocus, StrDefEvent)

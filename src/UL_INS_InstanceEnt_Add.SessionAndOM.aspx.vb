@@ -322,7 +322,6 @@ Partial Public Class UL_INS_InstanceEnt_Add
            Dim dsCmb As DataSet
            Dim strSelected As String = "<Select>"
            Dim strValSelected As String = ""
-           Dim intResult As Integer
            Dim intLoop As Integer
            ' The timestamp is the formatted date, two spaces, then TimeOfDay, e.g. "<date>
            ' 14:05:09.1234567". It is set before the request is serialized.
@@ -475,7 +474,7 @@ Partial Public Class UL_INS_InstanceEnt_Add
 #Region "DB Operations"
    Public Function FnSaveValues()
        Try
-           Dim StrFuncRtnValue(), StrXMLMsg As String
+           Dim StrFuncRtnValue() As String
 
            ' The dataset is refreshed from the controls first so the request carries the current
            ' entries.
@@ -495,7 +494,7 @@ Partial Public Class UL_INS_InstanceEnt_Add
 
    Public Function FnRetValues() As String
        Try
-           Dim StrFuncRtnValue(), StrXMLMsg As String
+           Dim StrFuncRtnValue() As String
 
            FnAssignToDataset()
 
@@ -513,7 +512,7 @@ Partial Public Class UL_INS_InstanceEnt_Add
 
    Public Function FnGetUnauthorised() As String
        Try
-           Dim StrFuncRtnValue(), StrXMLMsg As String
+           Dim StrFuncRtnValue() As String
 
            FnAssignToDataset()
            FnChangeColValues("evDateTime", Format(Now.Date(), Global_asax.DateFormat) & "  " & Now().TimeOfDay.ToString())
@@ -528,7 +527,7 @@ Partial Public Class UL_INS_InstanceEnt_Add
 
    Public Function FnGetHistoryValues() As String
        Try
-           Dim StrFuncRtnValue(), StrXMLMsg As String
+           Dim StrFuncRtnValue() As String
 
            FnAssignToDataset()
            FnChangeColValues("evDateTime", Format(Now.Date(), Global_asax.DateFormat) & "  " & Now().TimeOfDay.ToString())
@@ -543,7 +542,7 @@ Partial Public Class UL_INS_InstanceEnt_Add
 
    Public Function FnGetDraftValues() As String
        Try
-           Dim StrFuncRtnValue(), StrXMLMsg As String
+           Dim StrFuncRtnValue() As String
 
            FnAssignToDataset()
            FnChangeColValues("evDateTime", Format(Now.Date(), Global_asax.DateFormat) & "  " & Now().TimeOfDay.ToString())

@@ -535,20 +535,20 @@ Partial Public Class UL_INS_InstanceEnt_View
             ' produce a call with an empty name.
             Dim TaskNames() As String = Split(Value, "|")
             Dim iCnt As Integer
-            Dim ztr As String
+            Dim StrScript As String
             ' Last index of the split array. Splitting an empty string still yields one empty
             ' entry, so the loop always runs at least once.
             Dim FullLen As Integer = TaskNames.Length - 1
             For iCnt = 0 To FullLen
                 If FnName <> "" Then
-                    ztr += FnName + "('" + TaskNames(iCnt) + "');"
+                    StrScript += FnName + "('" + TaskNames(iCnt) + "');"
                 Else
                     FnExeCuteServerTasks(TaskNames(iCnt))
                 End If
             Next
             ' With an empty FnName nothing is appended, so the return is Nothing and only the
             ' server calls matter.
-            Return ztr
+            Return StrScript
         Catch
             Throw
         End Try

@@ -195,7 +195,6 @@ Partial Public Class UL_INS_InstanceEnt_View
 
     Private Function FnIsMsgTypeExist(ByVal StrXML As String, ByVal MsgType As String) As Boolean
         Dim BackEnd As System.Xml.XmlNode
-        Dim BackEndChld As System.Xml.XmlNode
         Dim LoopCnt As Integer
         Try
             Dim MsgXDoc As New System.Xml.XmlDocument
