@@ -413,12 +413,10 @@ Partial Class UL_INS_CommsnDetls_Add
     End Function
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim StrUnAuthorId(2) As String
             Dim StrUnqId As String = Session("UNQID")
             ' The lookup is keyed on the session's UNQID, so the result depends on the signed-in
             ' session as well as the screen and key fields.
-            StrUnAuthorId = objUIFunctions.FnGetUnAuthorizedId(StrUnqId, ScrId, KeyFields)
-            Return StrUnAuthorId
+            Return objUIFunctions.FnGetUnAuthorizedId(StrUnqId, ScrId, KeyFields)
         Catch
             Throw
         End Try

@@ -308,7 +308,7 @@ Partial Public Class UL_INS_CommsnDetls_Add
 
     Public Function FnChkDBNull(ByVal strValue As Object, ByVal StrType As Object)
         If IsDBNull(strValue) Then strValue = If(UCase(Trim(StrType)) = "STRING", "", 0)
-        strValue = Replace(Replace(Replace(strValue, ControlChars.CrLf, ""), Chr(13), ""), Chr(10), "")
+        strValue = Replace(Replace(Replace(strValue, ControlChars.CrLf, ""), ControlChars.Cr, ""), ControlChars.Lf, "")
         Return Trim(strValue)
     End Function
 

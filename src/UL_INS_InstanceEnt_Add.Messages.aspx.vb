@@ -356,12 +356,10 @@ Partial Class UL_INS_InstanceEnt_Add
     Private Function FnRetPageHdnVal(ByVal Value As String, ByVal ForMenuOrScreenOrPathOrRights As Integer) As String
         Try
             Dim strArr(4) As String
-            Dim strRetVal As String
             strArr = Split(Value, "|")
             'to handle access rights conditions
             If strArr.Length >= ForMenuOrScreenOrPathOrRights Then
-                strRetVal = strArr(ForMenuOrScreenOrPathOrRights - 1)
-                Return strRetVal
+                Return strArr(ForMenuOrScreenOrPathOrRights - 1)
             Else
                 Return ""
             End If
@@ -372,11 +370,9 @@ Partial Class UL_INS_InstanceEnt_Add
 
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim strResTags(2) As String
             Dim UserId As String
             UserId = Session.Item("UNQID")
-            strResTags = objUIFunctions.FnGetUnAuthorizedId(UserId, ScrId, KeyFields)
-            Return strResTags
+            Return objUIFunctions.FnGetUnAuthorizedId(UserId, ScrId, KeyFields)
         Catch
             Throw
         End Try

@@ -98,8 +98,8 @@ Partial Public Class UL_INS_InstanceEnt_Add
            ' CRLF pairs go first, then lone CR and LF. For example, "AB" & CrLf & " " returns
            ' "AB".
            strValue = Replace(strValue, ControlChars.CrLf, "")
-           strValue = Replace(strValue, Chr(13), "")
-           strValue = Replace(strValue, Chr(10), "")
+           strValue = Replace(strValue, ControlChars.Cr, "")
+           strValue = Replace(strValue, ControlChars.Lf, "")
 
            Return Trim(strValue)
        Catch

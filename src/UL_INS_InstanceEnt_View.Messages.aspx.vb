@@ -372,10 +372,8 @@ Partial Public Class UL_INS_InstanceEnt_View
 #Region "Function to get UnAuthorised ID"
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim DblUAId(2) As String
             Dim UnqSsnId As String = Session("UNQID")
-            DblUAId = objUIFunctions.FnGetUnAuthorizedId(UnqSsnId, ScrId, KeyFields)
-            Return DblUAId
+            Return objUIFunctions.FnGetUnAuthorizedId(UnqSsnId, ScrId, KeyFields)
         Catch
             Throw
         End Try
