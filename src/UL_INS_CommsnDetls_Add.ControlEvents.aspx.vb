@@ -22,15 +22,15 @@ Partial Public Class UL_INS_CommsnDetls_Add
 
     Private Sub btnHdnErrMsg_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
         Dim blnCancelMode As Boolean
-        Dim strErrMsg As String
+        Dim strMsgAnswer As String
 
         Try
 
             ''to check errormessage after click ok button
             blnCancelMode = False
-            strErrMsg = HdnErrMsgvalue.Value
+            strMsgAnswer = HdnErrMsgvalue.Value
 
-            If strErrMsg = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
+            If strMsgAnswer = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -74,7 +74,7 @@ Partial Public Class UL_INS_CommsnDetls_Add
                     If ViewState("IsFromEvent") <> "True" Then
                         If ToolTxt.Value = "C" Then
                             If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
-                                If strErrMsg = "N" Then
+                                If strMsgAnswer = "N" Then
                                     blnCancelMode = True
                                 Else
                                     If blnHasChildPage Then

@@ -20,11 +20,11 @@ Partial Public Class UL_INS_InstanceEnt_Add
 
         Try
             Dim blnExpErrRes As Boolean = False
-            Dim pb4str As String
+            Dim strMsgAnswer As String
             Dim values() As String
             Dim blnAllowErrOverride As Boolean
-            pb4str = HdnErrMsgvalue.Value
-            blnAllowErrOverride = pb4str = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions"))
+            strMsgAnswer = HdnErrMsgvalue.Value
+            blnAllowErrOverride = strMsgAnswer = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions"))
             If blnAllowErrOverride = True Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
@@ -39,9 +39,9 @@ Partial Public Class UL_INS_InstanceEnt_Add
                     End If
                     ViewState("IsFromPostBack") = "False"
 
-                    Dim pageCSV As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-                    Session(pageCSV & "EntColl") = Nothing
-                    Session(pageCSV & "Dsflds") = Nothing
+                    Dim key As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                    Session(key & "EntColl") = Nothing
+                    Session(key & "Dsflds") = Nothing
                     Exit Sub
                 End If
 
@@ -65,7 +65,7 @@ Partial Public Class UL_INS_InstanceEnt_Add
                     If ToolTxt.Value = "C" Then
 
                         If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
-                            If pb4str = "N" Then
+                            If strMsgAnswer = "N" Then
                                 blnExpErrRes = True
                             ElseIf blnHasChildPage = True Then
                                 ViewState("OprtnTagTemp") = FnRtnColValue("evOprtnTag")

@@ -222,10 +222,10 @@ Partial Public Class UL_INS_InstanceEnt_Add
            If ResValue <> Nothing Then
                ' This matches the first DETAIL/Table whose PageCtlName equals StrName and
                ' rewrites its first PageCtlCaption.
-               Dim Pr2 As String = "DETAIL/Table[PageCtlName='" & StrName & "']/PageCtlName"
-               Dim child2 As XmlNode = xmlDoc.SelectSingleNode(Pr2)
-               If Not IsNothing(child2) Then
-                   Dim valueNodes As XmlNodeList = child2.ParentNode.SelectNodes("PageCtlCaption")
+               Dim StrXPath As String = "DETAIL/Table[PageCtlName='" & StrName & "']/PageCtlName"
+               Dim xNode As XmlNode = xmlDoc.SelectSingleNode(StrXPath)
+               If Not IsNothing(xNode) Then
+                   Dim valueNodes As XmlNodeList = xNode.ParentNode.SelectNodes("PageCtlCaption")
                    If valueNodes.Count > 0 Then
                        valueNodes.Item(0).InnerText = ResValue
                        BlnFndCtl = True

@@ -152,15 +152,15 @@ Partial Public Class UL_INS_InstanceEnt_View
     Function FnAssignToDataset()
 
         Try
-            Dim drINSINS_tInstEnt As DataRow
+            Dim drINS_tInstEnt As DataRow
             ' A row count cannot be negative, so this test only means "no row yet".
             If dsFlds.Tables("INS_tInstEnt").Rows.Count <= 0 Then
-                drINSINS_tInstEnt = dsFlds.Tables("INS_tInstEnt").NewRow
-                dsFlds.Tables("INS_tInstEnt").Rows.Add(drINSINS_tInstEnt)
+                drINS_tInstEnt = dsFlds.Tables("INS_tInstEnt").NewRow
+                dsFlds.Tables("INS_tInstEnt").Rows.Add(drINS_tInstEnt)
             Else
-                drINSINS_tInstEnt = dsFlds.Tables("INS_tInstEnt").Rows(0)
+                drINS_tInstEnt = dsFlds.Tables("INS_tInstEnt").Rows(0)
             End If
-            With drINSINS_tInstEnt
+            With drINS_tInstEnt
                 .Item("DBrID") = DTXTBrID.Text
                 .Item("BrID") = TXTBrID.Text
                 .Item("DPrdID") = DTXTPrdID.Text
@@ -197,14 +197,14 @@ Partial Public Class UL_INS_InstanceEnt_View
                 .Item("AccountDet") = objEncoder.Encode(MULAccountDet.Text)
             End With
 
-            Dim drCONTROLTBLCONTROL As DataRow
+            Dim drTBLCONTROL As DataRow
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
-                drCONTROLTBLCONTROL = dsFlds.Tables("TBLCONTROL").NewRow
-                dsFlds.Tables("TBLCONTROL").Rows.Add(drCONTROLTBLCONTROL)
+                drTBLCONTROL = dsFlds.Tables("TBLCONTROL").NewRow
+                dsFlds.Tables("TBLCONTROL").Rows.Add(drTBLCONTROL)
             Else
-                drCONTROLTBLCONTROL = dsFlds.Tables("TBLCONTROL").Rows(0)
+                drTBLCONTROL = dsFlds.Tables("TBLCONTROL").Rows(0)
             End If
-            With drCONTROLTBLCONTROL
+            With drTBLCONTROL
                 .Item("CusAdd") = HDNCusAdd.Value
                 .Item("HdnRead") = HDNHdnRead.Value
                 .Item("NomAdd") = HDNNomAdd.Value
@@ -220,14 +220,14 @@ Partial Public Class UL_INS_InstanceEnt_View
                 .Item("IfExist") = FnRtnBlnValue(CHKIfExist)
             End With
 
-            Dim drADDSAM_tAddDetl As DataRow
+            Dim drSAM_tAddDetl As DataRow
             If dsFlds.Tables("SAM_tAddDetl").Rows.Count <= 0 Then
-                drADDSAM_tAddDetl = dsFlds.Tables("SAM_tAddDetl").NewRow
-                dsFlds.Tables("SAM_tAddDetl").Rows.Add(drADDSAM_tAddDetl)
+                drSAM_tAddDetl = dsFlds.Tables("SAM_tAddDetl").NewRow
+                dsFlds.Tables("SAM_tAddDetl").Rows.Add(drSAM_tAddDetl)
             Else
-                drADDSAM_tAddDetl = dsFlds.Tables("SAM_tAddDetl").Rows(0)
+                drSAM_tAddDetl = dsFlds.Tables("SAM_tAddDetl").Rows(0)
             End If
-            With drADDSAM_tAddDetl
+            With drSAM_tAddDetl
                 ' HDNCusAdd and HDNNomAdd are stored twice, here and in TBLCONTROL's CusAdd and
                 ' NomAdd, so both copies match after every assignment. Changing one of these
                 ' without the other lets the copies drift apart, and on the way back the ADDRESS
@@ -236,14 +236,14 @@ Partial Public Class UL_INS_InstanceEnt_View
                 .Item("NomineeAdd") = HDNNomAdd.Value
             End With
 
-            Dim drBrID_tCashTrans As DataRow
+            Dim drSAM_tBrMst As DataRow
             If dsFlds.Tables("SAM_tBrMst").Rows.Count <= 0 Then
-                drBrID_tCashTrans = dsFlds.Tables("SAM_tBrMst").NewRow
-                dsFlds.Tables("SAM_tBrMst").Rows.Add(drBrID_tCashTrans)
+                drSAM_tBrMst = dsFlds.Tables("SAM_tBrMst").NewRow
+                dsFlds.Tables("SAM_tBrMst").Rows.Add(drSAM_tBrMst)
             Else
-                drBrID_tCashTrans = dsFlds.Tables("SAM_tBrMst").Rows(0)
+                drSAM_tBrMst = dsFlds.Tables("SAM_tBrMst").Rows(0)
             End If
-            With drBrID_tCashTrans
+            With drSAM_tBrMst
                 ' This text box is separate from TXTBrID and fills SAM_tBrMst, not INS_tInstEnt,
                 ' despite the variable name.
                 .Item("BrId_SAM_tBrMst") = TXTBrId_SAM_tBrMst.Text
@@ -274,14 +274,14 @@ Partial Public Class UL_INS_InstanceEnt_View
                 .Item("ApplnLName") = TXTApplnLName.Text
             End With
 
-            Dim drCONTROLTBLCONTROLDEF As DataRow
+            Dim drTBLCONTROLDEF As DataRow
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
-                drCONTROLTBLCONTROLDEF = dsFlds.Tables("TBLCONTROLDEF").NewRow
-                dsFlds.Tables("TBLCONTROLDEF").Rows.Add(drCONTROLTBLCONTROLDEF)
+                drTBLCONTROLDEF = dsFlds.Tables("TBLCONTROLDEF").NewRow
+                dsFlds.Tables("TBLCONTROLDEF").Rows.Add(drTBLCONTROLDEF)
             Else
-                drCONTROLTBLCONTROLDEF = dsFlds.Tables("TBLCONTROLDEF").Rows(0)
+                drTBLCONTROLDEF = dsFlds.Tables("TBLCONTROLDEF").Rows(0)
             End If
-            With drCONTROLTBLCONTROLDEF
+            With drTBLCONTROLDEF
                 .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
                 .Item("URL") = HDN_URL.Value
                 .Item("DynTlBrChange") = HdnDynTlBrChange.Value
@@ -315,14 +315,14 @@ Partial Public Class UL_INS_InstanceEnt_View
             sbModifiedBy.InnerText = FnRtnColValue("evModifiedBy")
             sbModifiedDate.InnerText = FnRtnColValue("evModifiedDate")
 
-            Dim drINSINS_tInstEnt As DataRow
+            Dim drINS_tInstEnt As DataRow
             If dsFlds.Tables("INS_tInstEnt").Rows.Count <= 0 Then
-                drINSINS_tInstEnt = dsFlds.Tables("INS_tInstEnt").NewRow
-                dsFlds.Tables("INS_tInstEnt").Rows.Add(drINSINS_tInstEnt)
+                drINS_tInstEnt = dsFlds.Tables("INS_tInstEnt").NewRow
+                dsFlds.Tables("INS_tInstEnt").Rows.Add(drINS_tInstEnt)
             Else
-                drINSINS_tInstEnt = dsFlds.Tables("INS_tInstEnt").Rows(0)
+                drINS_tInstEnt = dsFlds.Tables("INS_tInstEnt").Rows(0)
             End If
-            With drINSINS_tInstEnt
+            With drINS_tInstEnt
                 ' Every value goes through FnChkDBNull because a freshly initialised row holds
                 ' DBNull in each column.
                 DTXTBrID.Text = FnChkDBNull(.Item("DBrID"), "String")
@@ -359,14 +359,14 @@ Partial Public Class UL_INS_InstanceEnt_View
                 MULAccountDet.Text = objEncoder.Decode(FnChkDBNull(.Item("AccountDet"), "String"))
             End With
 
-            Dim drCONTROLTBLCONTROL As DataRow
+            Dim drTBLCONTROL As DataRow
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
-                drCONTROLTBLCONTROL = dsFlds.Tables("TBLCONTROL").NewRow
-                dsFlds.Tables("TBLCONTROL").Rows.Add(drCONTROLTBLCONTROL)
+                drTBLCONTROL = dsFlds.Tables("TBLCONTROL").NewRow
+                dsFlds.Tables("TBLCONTROL").Rows.Add(drTBLCONTROL)
             Else
-                drCONTROLTBLCONTROL = dsFlds.Tables("TBLCONTROL").Rows(0)
+                drTBLCONTROL = dsFlds.Tables("TBLCONTROL").Rows(0)
             End If
-            With drCONTROLTBLCONTROL
+            With drTBLCONTROL
                 HDNCusAdd.Value = FnChkDBNull(.Item("CusAdd"), "String")
                 HDNHdnRead.Value = FnChkDBNull(.Item("HdnRead"), "String")
                 HDNNomAdd.Value = FnChkDBNull(.Item("NomAdd"), "String")
@@ -381,14 +381,14 @@ Partial Public Class UL_INS_InstanceEnt_View
                 FnSetBlnValue(CHKIfExist, FnChkDBNull(.Item("IfExist"), "String"))
             End With
 
-            Dim drADDSAM_tAddDetl As DataRow
+            Dim drSAM_tAddDetl As DataRow
             If dsFlds.Tables("SAM_tAddDetl").Rows.Count <= 0 Then
-                drADDSAM_tAddDetl = dsFlds.Tables("SAM_tAddDetl").NewRow
-                dsFlds.Tables("SAM_tAddDetl").Rows.Add(drADDSAM_tAddDetl)
+                drSAM_tAddDetl = dsFlds.Tables("SAM_tAddDetl").NewRow
+                dsFlds.Tables("SAM_tAddDetl").Rows.Add(drSAM_tAddDetl)
             Else
-                drADDSAM_tAddDetl = dsFlds.Tables("SAM_tAddDetl").Rows(0)
+                drSAM_tAddDetl = dsFlds.Tables("SAM_tAddDetl").Rows(0)
             End If
-            With drADDSAM_tAddDetl
+            With drSAM_tAddDetl
                 ' This runs after the TBLCONTROL block has already set HDNCusAdd and HDNNomAdd, so
                 ' ADDRESS and NomineeAdd overwrite CusAdd and NomAdd. If the two tables disagree,
                 ' the SAM_tAddDetl values are the ones the page shows. Moving this block above the
@@ -397,14 +397,14 @@ Partial Public Class UL_INS_InstanceEnt_View
                 HDNNomAdd.Value = FnChkDBNull(.Item("NomineeAdd"), "String")
             End With
 
-            Dim drBrID_tCashTrans As DataRow
+            Dim drSAM_tBrMst As DataRow
             If dsFlds.Tables("SAM_tBrMst").Rows.Count <= 0 Then
-                drBrID_tCashTrans = dsFlds.Tables("SAM_tBrMst").NewRow
-                dsFlds.Tables("SAM_tBrMst").Rows.Add(drBrID_tCashTrans)
+                drSAM_tBrMst = dsFlds.Tables("SAM_tBrMst").NewRow
+                dsFlds.Tables("SAM_tBrMst").Rows.Add(drSAM_tBrMst)
             Else
-                drBrID_tCashTrans = dsFlds.Tables("SAM_tBrMst").Rows(0)
+                drSAM_tBrMst = dsFlds.Tables("SAM_tBrMst").Rows(0)
             End If
-            With drBrID_tCashTrans
+            With drSAM_tBrMst
                 TXTBrId_SAM_tBrMst.Text = FnChkDBNull(.Item("BrId_SAM_tBrMst"), "String")
             End With
 
@@ -433,14 +433,14 @@ Partial Public Class UL_INS_InstanceEnt_View
                 TXTApplnLName.Text = FnChkDBNull(.Item("ApplnLName"), "String")
             End With
 
-            Dim drCONTROLTBLCONTROLDEF As DataRow
+            Dim drTBLCONTROLDEF As DataRow
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
-                drCONTROLTBLCONTROLDEF = dsFlds.Tables("TBLCONTROLDEF").NewRow
-                dsFlds.Tables("TBLCONTROLDEF").Rows.Add(drCONTROLTBLCONTROLDEF)
+                drTBLCONTROLDEF = dsFlds.Tables("TBLCONTROLDEF").NewRow
+                dsFlds.Tables("TBLCONTROLDEF").Rows.Add(drTBLCONTROLDEF)
             Else
-                drCONTROLTBLCONTROLDEF = dsFlds.Tables("TBLCONTROLDEF").Rows(0)
+                drTBLCONTROLDEF = dsFlds.Tables("TBLCONTROLDEF").Rows(0)
             End If
-            With drCONTROLTBLCONTROLDEF
+            With drTBLCONTROLDEF
                 HDN_HDU_PK_ID.Value = FnChkDBNull(.Item("HDU_PK_ID"), "String")
                 HDN_URL.Value = FnChkDBNull(.Item("URL"), "String")
                 HdnDynTlBrChange.Value = FnChkDBNull(.Item("DynTlBrChange"), "String")

@@ -299,12 +299,12 @@ Partial Public Class UL_INS_InstanceEnt_View
     End Function
     Public Function FnClearDataset()
         Try
-            Dim drwINS_tInstEnt As DataRow
+            Dim dr As DataRow
             ' Each table must already exist in dsFlds. An empty table gets one row first, because
             ' Rows(0) on an empty table throws.
             If dsFlds.Tables("INS_tInstEnt").Rows.Count <= 0 Then
-                drwINS_tInstEnt = dsFlds.Tables("INS_tInstEnt").NewRow
-                dsFlds.Tables("INS_tInstEnt").Rows.Add(drwINS_tInstEnt)
+                dr = dsFlds.Tables("INS_tInstEnt").NewRow
+                dsFlds.Tables("INS_tInstEnt").Rows.Add(dr)
             End If
             ' Only row 0 is cleared; any further rows stay as they are.
             With dsFlds.Tables("INS_tInstEnt").Rows(0)
@@ -338,8 +338,8 @@ Partial Public Class UL_INS_InstanceEnt_View
                 .Item("AccountDet") = ""
             End With
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
-                drwINS_tInstEnt = dsFlds.Tables("TBLCONTROL").NewRow
-                dsFlds.Tables("TBLCONTROL").Rows.Add(drwINS_tInstEnt)
+                dr = dsFlds.Tables("TBLCONTROL").NewRow
+                dsFlds.Tables("TBLCONTROL").Rows.Add(dr)
             End If
             With dsFlds.Tables("TBLCONTROL").Rows(0)
                 .Item("CusAdd") = ""
@@ -356,31 +356,31 @@ Partial Public Class UL_INS_InstanceEnt_View
                 .Item("IfExist") = ""
             End With
             If dsFlds.Tables("SAM_tAddDetl").Rows.Count <= 0 Then
-                drwINS_tInstEnt = dsFlds.Tables("SAM_tAddDetl").NewRow
-                dsFlds.Tables("SAM_tAddDetl").Rows.Add(drwINS_tInstEnt)
+                dr = dsFlds.Tables("SAM_tAddDetl").NewRow
+                dsFlds.Tables("SAM_tAddDetl").Rows.Add(dr)
             End If
             With dsFlds.Tables("SAM_tAddDetl").Rows(0)
                 .Item("ADDRESS") = ""
                 .Item("NomineeAdd") = ""
             End With
             If dsFlds.Tables("SAM_tBrMst").Rows.Count <= 0 Then
-                drwINS_tInstEnt = dsFlds.Tables("SAM_tBrMst").NewRow
-                dsFlds.Tables("SAM_tBrMst").Rows.Add(drwINS_tInstEnt)
+                dr = dsFlds.Tables("SAM_tBrMst").NewRow
+                dsFlds.Tables("SAM_tBrMst").Rows.Add(dr)
             End If
             With dsFlds.Tables("SAM_tBrMst").Rows(0)
                 .Item("BrId_SAM_tBrMst") = ""
             End With
             If dsFlds.Tables("DEP_tAcctNominLnk").Rows.Count <= 0 Then
-                drwINS_tInstEnt = dsFlds.Tables("DEP_tAcctNominLnk").NewRow
-                dsFlds.Tables("DEP_tAcctNominLnk").Rows.Add(drwINS_tInstEnt)
+                dr = dsFlds.Tables("DEP_tAcctNominLnk").NewRow
+                dsFlds.Tables("DEP_tAcctNominLnk").Rows.Add(dr)
             End If
             With dsFlds.Tables("DEP_tAcctNominLnk").Rows(0)
                 .Item("NominID") = ""
                 .Item("NominReln") = ""
             End With
             If dsFlds.Tables("DEP_tApplntNomneeDetl").Rows.Count <= 0 Then
-                drwINS_tInstEnt = dsFlds.Tables("DEP_tApplntNomneeDetl").NewRow
-                dsFlds.Tables("DEP_tApplntNomneeDetl").Rows.Add(drwINS_tInstEnt)
+                dr = dsFlds.Tables("DEP_tApplntNomneeDetl").NewRow
+                dsFlds.Tables("DEP_tApplntNomneeDetl").Rows.Add(dr)
             End If
             With dsFlds.Tables("DEP_tApplntNomneeDetl").Rows(0)
                 .Item("Title") = ""
@@ -388,8 +388,8 @@ Partial Public Class UL_INS_InstanceEnt_View
                 .Item("ApplnLName") = ""
             End With
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
-                drwINS_tInstEnt = dsFlds.Tables("TBLCONTROLDEF").NewRow
-                dsFlds.Tables("TBLCONTROLDEF").Rows.Add(drwINS_tInstEnt)
+                dr = dsFlds.Tables("TBLCONTROLDEF").NewRow
+                dsFlds.Tables("TBLCONTROLDEF").Rows.Add(dr)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
                 .Item("HDU_PK_ID") = ""
@@ -399,8 +399,8 @@ Partial Public Class UL_INS_InstanceEnt_View
             End With
             ' This table only needs a row to exist here; ProcClearOMTaskDS resets its contents.
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then
-                drwINS_tInstEnt = dsFlds.Tables("TBLOMTASK").NewRow
-                dsFlds.Tables("TBLOMTASK").Rows.Add(drwINS_tInstEnt)
+                dr = dsFlds.Tables("TBLOMTASK").NewRow
+                dsFlds.Tables("TBLOMTASK").Rows.Add(dr)
             End If
             ProcClearOMTaskDS(dsFlds)
         Catch

@@ -387,15 +387,15 @@ Partial Public Class UL_INS_InstanceEnt_View
         ' exception, navigates up after a refused page, or restores the toolbar action that
         ' was in effect before the message.
         Dim blnShowPopUp As Boolean
-        Dim strMsgType As String
-        Dim SPLIT() As String
+        Dim strMsgAnswer As String
+        Dim Values() As String
         Try
             blnShowPopUp = False
-            strMsgType = HdnErrMsgvalue.Value
+            strMsgAnswer = HdnErrMsgvalue.Value
             ' A "Y" reply to a message containing BRExceptions allows the override and replays
             ' the earlier action. The value is then cleared so the override is not applied
             ' again.
-            If strMsgType = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
+            If strMsgAnswer = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -418,16 +418,16 @@ Partial Public Class UL_INS_InstanceEnt_View
                 ElseIf Not IsNothing(ViewState("IsFromEvent")) Then
                     ' For example, "True#btnHidden" splits into "True" and "btnHidden", so the
                     ' flag becomes "True" and focus goes to btnHidden.
-                    SPLIT = ViewState("IsFromEvent").Split("#")
-                    Select Case SPLIT.Length
+                    Values = ViewState("IsFromEvent").Split("#")
+                    Select Case Values.Length
                         Case Is = 0
                             ViewState("IsFromEvent") = "False"
                         Case Is = 1
-                            ViewState("IsFromEvent") = SPLIT(0)
+                            ViewState("IsFromEvent") = Values(0)
                             'This variable is set for maintaining the foucus in the field which is given focus at runtime
                         Case Is = 2
-                            ViewState("IsFromEvent") = SPLIT(0)
-                            SetFocus(SPLIT(1))
+                            ViewState("IsFromEvent") = Values(0)
+                            SetFocus(Values(1))
                     End Select
                 End If
                 ' When the message came from an event, the flag is only reset at 394 and the
@@ -438,7 +438,7 @@ Partial Public Class UL_INS_InstanceEnt_View
                     ' previous action becomes "M".
                     If ToolTxt.Value = "C" Then
                         If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
-                            If strMsgType = "N" Then
+                            If strMsgAnswer = "N" Then
                                 blnShowPopUp = True
                             ElseIf blnHasChildPage Then
                                 ViewState("OprtnTagTemp") = FnRtnColValue("evOprtnTag")
