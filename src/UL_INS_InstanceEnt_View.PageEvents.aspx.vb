@@ -95,8 +95,8 @@ Partial Public Class UL_INS_InstanceEnt_View
                 ''###CAPTION FOR MANDATORY FIELD"
                 StrXmlCaption = FnXMLforCaption()
                 ' The caption XML is loaded, filled in and serialised back. It is cached in
-                ' ViewState together with the schema, so postbacks reuse both at 141-144
-                ' without rebuilding them.
+                ' ViewState together with the schema, so postbacks read both back
+                ' from there without rebuilding them.
                 Dim objDocument As New System.Xml.XmlDocument
                 objDocument.LoadXml(StrXmlCaption)
                 ProcAsgnValToCaptn(objDocument)
@@ -122,7 +122,7 @@ Partial Public Class UL_INS_InstanceEnt_View
                         Session.Remove("PrntIDs")
                         ' The parent's toolbar action is kept under this page's session key
                         ' prefix. When it is empty, loading stops here and the storage calls
-                        ' at 148-149 are skipped.
+                        ' at the end of Page_Load are skipped.
                         OPRTN = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
                         If OPRTN = "" Then
                             Exit Sub
@@ -131,7 +131,7 @@ Partial Public Class UL_INS_InstanceEnt_View
                         GetEntColFrmStorage()
                         GetDsfldsFrmSession()
                         ' The saved dataset is parked in Session("Dsflds") so it can be put
-                        ' back into dsFlds at 112 after the toolbar action has run. The
+                        ' back into dsFlds below, after the toolbar action has run. The
                         ' temporary key is then removed.
                         Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
                         FnExecuteTask(False)
@@ -401,7 +401,7 @@ Partial Public Class UL_INS_InstanceEnt_View
                 FnToolbarActions(ToolTxt.Value.Trim, True)
                 HdnErrMsgvalue.Value = ""
             Else
-                ' IsFromPostBack is set at 46 and 131. On a child page, BtnUp makes the
+                ' IsFromPostBack is set in Page_Load. On a child page, BtnUp makes the
                 ' parent's load replay its toolbar action. This page's stored entities and
                 ' dataset are cleared so the next load starts fresh.
                 If ViewState("IsFromPostBack") = "True" Then
@@ -430,7 +430,7 @@ Partial Public Class UL_INS_InstanceEnt_View
                             SetFocus(Values(1))
                     End Select
                 End If
-                ' When the message came from an event, the flag is only reset at 394 and the
+                ' When the message came from an event, the flag is only reset above and the
                 ' toolbar state is left unchanged.
                 If Not ViewState("IsFromEvent") = "True" Then
                     ' For a "C" action with a Process message, an "N" reply cancels.
